@@ -1,0 +1,2 @@
+Partial Public Class Changer_Base_de_Donnees_PostgreSQL_Designer
+End Class

@@ -1,0 +1,3 @@
+Partial Class MediaElement_Pause_Designer
+
+End Class

@@ -1,0 +1,91 @@
+Imports System.CodeDom
+
+''' <summary>
+''' Dialog for the image file to share. Param1 comes in from Modify and is read back by the action
+''' after OK.
+''' </summary>
+Public Class Partager_Image_Form
+    Inherits Plugins4.ActionForm
+
+#Region "Form Events"
+
+    Private Sub FonctionForm_Load(sender As Object, e As EventArgs) Handles Me.Load
+        'Spécifier les titres
+        With Me
+            .CancelButtonText = RM.GetString("CancelButtonText")
+            .Title = RM.GetString("DisplayName")
+            .Help_File = RM.GetString("Help_File")
+            .ParseCode_Button_Visible = True
+
+            .ActionTextBox1.Tools = .Tools
+            ' A new action starts with "File.jpg" in the box; a stored Param1 replaces it.
+            .ActionTextBox1.Text = "File.jpg"
+            If .Param1 <> Nothing Then .ActionTextBox1.Text = .Param1
+        End With
+    End Sub
+
+    Private Sub FonctionForm_OnOKButtonClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.OnOKButtonClicked
+        With Me
+            ' An empty name keeps the dialog open with no DialogResult set, so the action never
+            ' receives an empty Param1 through OK.
+            If .ActionTextBox1.Text = "" Then
+                MsgBox(RM.GetString("Aucun_Nom"), MsgBoxStyle.Exclamation)
+                Exit Sub
+            End If
+
+            .Param1 = .ActionTextBox1.Text
+            .DialogResult = Windows.Forms.DialogResult.OK
+            .Close()
+        End With
+    End Sub
+
+    Private Sub FonctionForm_OnCancelButtonClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.OnCancelButtonClicked
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    Private Sub FonctionForm_OnRefreshCodeButtonClick(sender As Object, e As EventArgs) Handles Me.OnRefreshCodeButtonClick
+        If ActionTextBox1.Text = "" Then
+            MsgBox(RM.GetString("Aucun_Nom"), MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
+
+        Dim sw As New IO.StringWriter
+        Dim awaitString As String = ""
+        ' The preview follows the async checkbox, so it matches what GetVBCode emits for the same
+        ' settings.
+        If Async_CheckBox_Checked Then awaitString = "Await "
+        Dim snip = New CodeDom.CodeSnippetExpression("e = " & awaitString & "CyvoLio_WinRTPlugin.ShareImage(e, " & Tools.TransformKeyVariables(ActionTextBox1.Text, True, True) & ")")
+        Dim provider As CodeDom.Compiler.CodeDomProvider = CodeDom.Compiler.CodeDomProvider.CreateProvider("VB")
+        provider.GenerateCodeFromExpression(snip, sw, New CodeDom.Compiler.CodeGeneratorOptions())
+        sw.Close()
+        CodeEditor_Text = sw.ToString
+    End Sub
+
+    Private Sub FonctionForm_OnParseCodeButtonClick(sender As CodeDom.CodeCompileUnit, e As EventArgs) Handles Me.OnParseCodeButtonClick
+        ' An empty compile unit is ignored. Only the first member of the first type in the first
+        ' namespace is scanned.
+        If sender Is Nothing OrElse sender.Namespaces.Count <= 0 Then Exit Sub
+
+        Dim lecodeInvoke As CodeDom.CodeMethodInvokeExpression
+        For Each Statement As CodeDom.CodeStatement In DirectCast(sender.Namespaces(0).Types(0).Members(0), CodeDom.CodeMemberMethod).Statements
+            If TypeOf Statement Is CodeDom.CodeExpressionStatement Then
+                If TypeOf DirectCast(Statement, CodeDom.CodeExpressionStatement).Expression Is CodeDom.CodeMethodInvokeExpression Then
+
+                    'Ajouter le code à la liste
+                    lecodeInvoke = DirectCast(DirectCast(Statement, CodeDom.CodeExpressionStatement).Expression, CodeDom.CodeMethodInvokeExpression)
+                    ' The file name is the second argument, after e. The count check guards the
+                    ' index, and only a literal is copied; if several calls match, the last one
+                    ' wins.
+                    If lecodeInvoke.Method.MethodName = "ShareImage" AndAlso lecodeInvoke.Parameters.Count >= 2 AndAlso TypeOf lecodeInvoke.Parameters(1) Is CodeDom.CodePrimitiveExpression Then
+                        ActionTextBox1.Text = CStr(DirectCast(lecodeInvoke.Parameters(1), CodeDom.CodePrimitiveExpression).Value)
+
+                    End If
+                End If
+            End If
+        Next
+    End Sub
+
+#End Region
+
+End Class

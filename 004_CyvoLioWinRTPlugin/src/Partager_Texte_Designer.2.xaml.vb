@@ -1,0 +1,45 @@
+Imports System.Activities.Presentation.PropertyEditing
+Imports System.Activities.Presentation.View
+Imports System.Activities.Presentation.Model
+Imports System.Activities.Presentation.Controls
+Imports System.Windows
+Imports CyvoLio.Plugins4
+
+Partial Public Class Partager_Texte_Designer
+
+    ''' <summary>
+    ''' Keeps the text box in step with Param1 when the action reports a change; other properties
+    ''' are ignored.
+    ''' </summary>
+    Private Sub ActionChanged(sender As Object, propertyName As String, e As EventArgs)
+        If propertyName = "Param1" Then
+            TextBox1.Text = CType(ModelItem.GetCurrentValue, Partager_Texte).Param1
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The culture is set before the labels load. The box then shows the current Param1, and the
+    ''' designer subscribes to the action's changes.
+    ''' </summary>
+    Private Sub ActivityDesigner_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
+        System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
+        RM = New Resources.ResourceManager("CyvoLio.WinRTPlugin.Partager_Texte", GetType(Partager_Texte).Assembly)
+
+        Label1.Content = RM.GetString("Designer_Text")
+        TextBlock1.Text = RM.GetString("Designer_Collaspe")
+
+        TextBox1.Text = CType(ModelItem.GetCurrentValue, Partager_Texte).Param1
+
+        AddHandler CType(ModelItem.GetCurrentValue, Partager_Texte).ActionChanged, AddressOf ActionChanged
+    End Sub
+
+    Private Sub TextBlock_MouseDown(sender As Object, e As RoutedEventArgs)
+    End Sub
+
+    Private Sub TextBlock_MouseUp(sender As Object, e As RoutedEventArgs)
+    End Sub
+
+    Private Sub IsEtendu_MouseUp(sender As Object, e As RoutedEventArgs)
+    End Sub
+
+End Class

@@ -121,7 +121,7 @@ Partial Public Class SettingsComboBox
     Private Sub SettingsComboBox_DropDownClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.DropDownClosed
         ' The selection is only taken when the popup reports Yes with exactly one row
         ' selected; otherwise the shown text and stored name stay as they were.
-        If Ctrl_Popup.DialogResult = Windows.Forms.DialogResult.Yes AndAlso Ctrl_Popup.ListView1.SelectedItems.Count = 1 Then
+        If Ctrl_Popup.DialogResult = System.Windows.Forms.DialogResult.Yes AndAlso Ctrl_Popup.ListView1.SelectedItems.Count = 1 Then
             Dim SelectedSetting As ListViewItem = Ctrl_Popup.ListView1.SelectedItems(0)
 
             Me.Items.Clear()

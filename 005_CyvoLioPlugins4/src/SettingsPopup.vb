@@ -40,7 +40,7 @@ Friend Class SettingsPopup
     Private Sub ListView1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.Click
         ' A click that selects nothing leaves the popup open.
         If ListView1.SelectedItems.Count = 1 Then
-            DialogResult = Windows.Forms.DialogResult.Yes
+            DialogResult = System.Windows.Forms.DialogResult.Yes
 
             ' Parent must be a PopupDropDown, or the cast throws.
             CType(Parent, CyvoLio.SZC.CustomComboBox.PopupDropDown).Close()

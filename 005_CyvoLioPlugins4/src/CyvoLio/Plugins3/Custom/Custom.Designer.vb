@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Namespace CyvoLio.Plugins3.Custom
+Namespace Global.CyvoLio.Plugins3.Custom
 
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0"), _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute()> _

@@ -1,0 +1,98 @@
+Imports System.CodeDom
+Imports CyvoLio.Plugins4
+
+Public Class Plugins4Tests
+
+    Private Class TestForm
+        Inherits ActionForm
+
+        Public ReadOnly Heard As New List(Of String)
+        Public Parsed As CodeCompileUnit
+
+        Private Sub Form_OK(sender As Object, e As EventArgs) Handles Me.OnOKButtonClicked
+            Heard.Add("OK")
+        End Sub
+
+        Private Sub Form_Cancel(sender As Object, e As EventArgs) Handles Me.OnCancelButtonClicked
+            Heard.Add("Cancel")
+        End Sub
+
+        Private Sub Form_Refresh(sender As Object, e As EventArgs) Handles Me.OnRefreshCodeButtonClick
+            Heard.Add("Refresh")
+            CodeEditor_Text = "x = 1"
+        End Sub
+
+        Private Sub Form_Parse(sender As CodeCompileUnit, e As EventArgs) Handles Me.OnParseCodeButtonClick
+            Heard.Add("Parse")
+            Parsed = sender
+        End Sub
+    End Class
+
+    Private Shared Function Statements(unit As CodeCompileUnit) As CodeStatementCollection
+        Return DirectCast(unit.Namespaces(0).Types(0).Members(0), CodeMemberMethod).Statements
+    End Function
+
+    <Fact>
+    Public Sub ActionForm_RaisesItsButtonsToTheDerivedForm_AndLeavesClosingToIt()
+        NewTools()
+        Using form As New TestForm With {.ParseCode_Button_Visible = True}
+            form.Show()
+            Click(form, "OK_Button")
+            Click(form, "Cancel_Button")
+            Click(form, "ShowCode_Button")
+            form.CodeEditor_Text = "r = CyvoLio_PostgreSQLPlugin.GetSingleValueOfRow_PostgreSQL(""t"", ""c"", 2)"
+            Click(form, "ParseCode_Button")
+
+            Assert.Equal({"OK", "Cancel", "Refresh", "Parse"}, form.Heard)
+            Assert.True(form.Visible)
+            Assert.Equal(DialogResult.None, form.DialogResult)
+            Assert.True(form.CodeEditor_Shown)
+            Dim assign = DirectCast(Statements(form.Parsed)(0), CodeAssignStatement)
+            Assert.Equal("r", DirectCast(assign.Left, CodeVariableReferenceExpression).VariableName)
+            Dim invoke = DirectCast(assign.Right, CodeMethodInvokeExpression)
+            Assert.Equal("GetSingleValueOfRow_PostgreSQL", invoke.Method.MethodName)
+            Assert.Equal({"t", "c", 2}, invoke.Parameters.Cast(Of CodePrimitiveExpression).Select(Function(p) p.Value))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Parser_GivesTheShapesTheParseHandlersRead()
+        Dim code = String.Join(vbLf, "Me.Video1.Pause()", "b = CyvoLio_PostgreSQLPlugin.GetDatabases_PostgreSQL()", "d = New System.Xml.Linq.XDocument(Nothing)", "e = Await CyvoLio_WinRTPlugin.ShareImage(e, ""f.png"")")
+        Dim lines = Statements(CyvoLio.SZVB.Parser.VBCodeParser.Parse(code))
+
+        Dim bareCall = DirectCast(DirectCast(lines(0), CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
+        Assert.Equal("Pause", bareCall.Method.MethodName)
+        Dim video = DirectCast(bareCall.Method.TargetObject, CodePropertyReferenceExpression)
+        Assert.Equal("Video1", video.PropertyName)
+        Assert.IsType(Of CodeThisReferenceExpression)(video.TargetObject)
+        Assert.Equal("GetDatabases_PostgreSQL", DirectCast(DirectCast(lines(1), CodeAssignStatement).Right, CodePropertyReferenceExpression).PropertyName)
+        Assert.IsType(Of CodeObjectCreateExpression)(DirectCast(lines(2), CodeAssignStatement).Right)
+        Dim awaited = DirectCast(DirectCast(lines(3), CodeAssignStatement).Right, CodeMethodInvokeExpression)
+        Assert.Equal("ShareImage", awaited.Method.MethodName)
+        Assert.Equal(0, CyvoLio.SZVB.Parser.VBCodeParser.Parse("x = = (").Namespaces.Count)
+    End Sub
+
+    <Fact>
+    Public Sub TransformKeyVariables_TurnsTypedTextIntoVB()
+        Dim tools = NewTools()
+        Assert.Equal("""Bonjour """"toi"""" """, tools.TransformKeyVariables("Bonjour ""toi"" ", True, True))
+        Assert.Equal("42", tools.TransformKeyVariables("42", False, False))
+        Assert.Equal("""Bonjour "" & texte & ""!""", tools.TransformKeyVariables("Bonjour %(VARIABLE=texte)%!", True, False))
+        Assert.Equal("nombre + 1", tools.TransformKeyVariables("%(VARIABLE=nombre)% + 1", False, False))
+        Assert.Equal("My.Application.Info.DirectoryPath & ""\a.xml""", tools.TransformKeyVariables("%(APPLICATION=APPLICATION_PATH)%\a.xml", True, True))
+        Assert.Equal("""""", tools.TransformKeyVariables(Nothing, True, True))
+        Assert.Equal("""""", tools.TransformKeyVariables("", True, False))
+    End Sub
+
+    <Fact>
+    Public Sub SettingAParam_RaisesActionChanged()
+        Dim action As New Action
+        Dim changed As New List(Of String)
+        AddHandler action.ActionChanged, Sub(sender, name, e) changed.Add(name)
+        action.Param1 = "a"
+        action.Param8 = "b"
+        Assert.Equal({"Param1", "Param8"}, changed)
+        Assert.Equal("b", action.Param8)
+    End Sub
+
+End Class

@@ -25,7 +25,7 @@ Friend Class ToolStripButton
         With Button
             .Dock = DockStyle.Fill
         End With
-        Me.Height = 22
+        If Me.Height <> 22 Then Me.Height = 22
     End Sub
 
 End Class

@@ -153,30 +153,33 @@ Partial Class ActionForm
         Me.Bottom_Panel.Controls.Add(Me.OK_Button)
         Me.Bottom_Panel.Controls.Add(Me.Cancel_Button)
         Me.Bottom_Panel.Dock = System.Windows.Forms.DockStyle.Bottom
-        Me.Bottom_Panel.Height = 40
+        Me.Bottom_Panel.Size = New System.Drawing.Size(560, 40)
         Me.Bottom_Panel.Name = "Bottom_Panel"
         '
         'ShowCode_Button
         '
         Me.ShowCode_Button.Image = My.Resources.Resources.show_code
+        Me.ShowCode_Button.AutoSize = True
         Me.ShowCode_Button.Location = New System.Drawing.Point(8, 8)
-        Me.ShowCode_Button.Size = New System.Drawing.Size(32, 25)
         Me.ShowCode_Button.Name = "ShowCode_Button"
+        Me.ShowCode_Button.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
+        resources.ApplyResources(Me.ShowCode_Button, "ShowCode_Button")
         Me.ToolTip1.SetToolTip(Me.ShowCode_Button, resources.GetString("ShowCode_Button.ToolTip"))
         '
         'Variables_Manager_Button
         '
         Me.Variables_Manager_Button.Image = My.Resources.Resources.gest_var
-        Me.Variables_Manager_Button.Location = New System.Drawing.Point(44, 8)
-        Me.Variables_Manager_Button.Size = New System.Drawing.Size(32, 25)
+        Me.Variables_Manager_Button.AutoSize = True
+        Me.Variables_Manager_Button.Location = New System.Drawing.Point(90, 8)
         Me.Variables_Manager_Button.Name = "Variables_Manager_Button"
+        Me.Variables_Manager_Button.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
         resources.ApplyResources(Me.Variables_Manager_Button, "Variables_Manager_Button")
-        Me.ToolTip1.SetToolTip(Me.Variables_Manager_Button, resources.GetString("Variables_Manager_Button.Text"))
+        Me.ToolTip1.SetToolTip(Me.Variables_Manager_Button, resources.GetString("Variables_Manager_Button.ToolTip"))
         '
         'Async_CheckBox
         '
         Me.Async_CheckBox.AutoSize = True
-        Me.Async_CheckBox.Location = New System.Drawing.Point(86, 12)
+        Me.Async_CheckBox.Location = New System.Drawing.Point(200, 12)
         Me.Async_CheckBox.Name = "Async_CheckBox"
         Me.Async_CheckBox.Visible = False
         resources.ApplyResources(Me.Async_CheckBox, "Async_CheckBox")
@@ -184,6 +187,7 @@ Partial Class ActionForm
         'OK_Button
         '
         Me.OK_Button.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.OK_Button.Location = New System.Drawing.Point(384, 8)
         Me.OK_Button.Name = "OK_Button"
         Me.OK_Button.Size = New System.Drawing.Size(80, 25)
         resources.ApplyResources(Me.OK_Button, "OK_Button")
@@ -191,6 +195,7 @@ Partial Class ActionForm
         'Cancel_Button
         '
         Me.Cancel_Button.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Cancel_Button.Location = New System.Drawing.Point(472, 8)
         Me.Cancel_Button.Name = "Cancel_Button"
         Me.Cancel_Button.Size = New System.Drawing.Size(80, 25)
         resources.ApplyResources(Me.Cancel_Button, "Cancel_Button")
@@ -209,8 +214,6 @@ Partial Class ActionForm
         Me.ShowIcon = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.OK_Button.Location = New System.Drawing.Point(Me.ClientSize.Width - 176, 8)
-        Me.Cancel_Button.Location = New System.Drawing.Point(Me.ClientSize.Width - 88, 8)
         Me.Header_Panel.ResumeLayout(False)
         Me.Header_Panel.PerformLayout()
         Me.Center_Panel.ResumeLayout(False)

@@ -141,7 +141,7 @@ Public Class ActionForm
     ''' </summary>
     Public Sub Variables_Manager_Button_Click(sender As Object, e As EventArgs) Handles Variables_Manager_Button.Click
         If Tools Is Nothing Then Return
-        Using dialog As New Form With {.Text = Variables_Manager_Button.Text, .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterParent,
+        Using dialog As New Form With {.Text = ToolTip1.GetToolTip(Variables_Manager_Button), .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterParent,
                                        .ClientSize = New Size(300, 90), .MinimizeBox = False, .MaximizeBox = False, .ShowInTaskbar = False}
             Dim name As New TextBox With {.Location = New Point(10, 10), .Width = 280}
             Dim isArray As New CheckBox With {.Location = New Point(10, 40), .AutoSize = True, .Text = RM.GetString("Tableau_Text")}

@@ -81,6 +81,23 @@ Public Module Dialogs
         Find(Of Button)(parent, buttonName).PerformClick()
     End Sub
 
+    ''' <summary>Clicks OK and closes the message box it shows; gives its message (Mono's MessageBoxForm keeps it in msgbox_text), or Nothing.</summary>
+    Public Function RefusedOK(dialog As Form) As String
+        Dim message As String = Nothing
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso Not TypeOf f Is ActionForm)
+                                   If box Is Nothing Then Return
+                                   timer.Stop()
+                                   box.Close()
+                                   message = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box))
+                               End Sub
+        timer.Start()
+        Click(dialog, "OK_Button")
+        timer.Dispose()
+        Return message
+    End Function
+
     ''' <summary>Raises the control's Click, as a mouse click does.</summary>
     Public Sub RaiseClick(control As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})

@@ -84,7 +84,7 @@ Public Class Creer_Document_XML
             ActionForm.Tools = Tools
 
             'Show the form
-            If ActionForm.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If ActionForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 
                 'Save the created vb code to reuse it if the action is modified
                 UseCustomVBCode = ActionForm.CodeEditor_Used
@@ -134,7 +134,7 @@ Public Class Creer_Document_XML
             CodeWriter.Close()
             ActionForm.CodeEditor_Text = CodeWriter.ToString
             'show the form
-            If ActionForm.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If ActionForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 
                 'Save the created vb code to reuse it if the action is modified
                 UseCustomVBCode = ActionForm.CodeEditor_Used
@@ -191,7 +191,7 @@ Public Class Creer_Document_XML
         RM = New ResourceManager("CyvoLio.XMLPlugin.Creer_Document_XML", GetType(Creer_Document_XML).Assembly)
 
         'If Build type is Error
-        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.erreur Then
+        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
 
             'Variable not array
             If errorToResole.ErrorNumber = "BC30311" Then

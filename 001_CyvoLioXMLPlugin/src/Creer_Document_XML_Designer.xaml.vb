@@ -26,7 +26,7 @@ Partial Public Class Creer_Document_XML_Designer
     ''' <param name="sender">Object which send this event</param>
     ''' <param name="e">Event arg</param>
     ''' <remarks></remarks>
-    Private Sub ActivityDesigner_Loaded(ByVal sender As Object, ByVal e As Windows.RoutedEventArgs) Handles Me.Loaded
+    Private Sub ActivityDesigner_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
 
         'set the language
         Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture

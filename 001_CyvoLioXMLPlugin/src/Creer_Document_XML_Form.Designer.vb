@@ -56,7 +56,7 @@ Partial Class Creer_Document_XML_Form
         resources.ApplyResources(Me.VariablesComboBox1, "VariablesComboBox1")
         Me.VariablesComboBox1.Name = "VariablesComboBox1"
         Me.VariablesComboBox1.Tools = Nothing
-        Me.VariablesComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.affectables
+        Me.VariablesComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.NotArrayOnly
         '
         'Creer_Document_XML_Form
         '

@@ -46,7 +46,7 @@ Public Class Creer_Document_XML_Form
             .Param1 = .VariablesComboBox1.GetSelectedVariableName
 
             ' Main and Modify save Param1 and the code only when the result is OK.
-            .DialogResult = Windows.Forms.DialogResult.OK
+            .DialogResult = System.Windows.Forms.DialogResult.OK
             .Close()
         End With
     End Sub

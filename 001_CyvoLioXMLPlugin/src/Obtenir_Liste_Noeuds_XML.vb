@@ -49,7 +49,7 @@ Public Class Obtenir_Liste_Noeuds_XML
 
         Using Autom_Fenetre As Obtenir_Liste_Noeuds_XML_Form = New Obtenir_Liste_Noeuds_XML_Form
             Autom_Fenetre.Tools = Me.Tools
-            If Autom_Fenetre.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If Autom_Fenetre.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
                 'Modification des données de la fonction
                 UseCustomVBCode = Autom_Fenetre.CodeEditor_Used
@@ -90,7 +90,7 @@ Public Class Obtenir_Liste_Noeuds_XML
             OTCW.Close()
             Autom_Fenetre.CodeEditor_Text = OTCW.ToString
 
-            If Autom_Fenetre.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If Autom_Fenetre.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
                 'Modification des données de la fonction
                 UseCustomVBCode = Autom_Fenetre.CodeEditor_Used

@@ -63,7 +63,7 @@ Partial Class Obtenir_Liste_Noeuds_XML_Form
         Me.ComboBox1.FormattingEnabled = True
         Me.ComboBox1.Name = "ComboBox1"
         Me.ComboBox1.Tools = Nothing
-        Me.ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.ToutesListe
+        Me.ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.ArrayOnly
         '
         'VariablesComboBox1
         '
@@ -75,7 +75,7 @@ Partial Class Obtenir_Liste_Noeuds_XML_Form
         Me.VariablesComboBox1.FormattingEnabled = True
         Me.VariablesComboBox1.Name = "VariablesComboBox1"
         Me.VariablesComboBox1.Tools = Nothing
-        Me.VariablesComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.ToutesSaufListe
+        Me.VariablesComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.NotArrayOnly
         '
         'Obtenir_Liste_Noeuds_XML_Form
         '

@@ -43,7 +43,7 @@ Public Class Obtenir_Liste_Noeuds_XML_Form
             .Param1 = .VariablesComboBox1.GetSelectedVariableName()
             .Param2 = .ComboBox1.GetSelectedVariableName
 
-            .DialogResult = Windows.Forms.DialogResult.OK
+            .DialogResult = System.Windows.Forms.DialogResult.OK
             .Close()
         End With
     End Sub

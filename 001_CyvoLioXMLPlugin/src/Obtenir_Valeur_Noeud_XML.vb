@@ -45,7 +45,7 @@ Public Class Obtenir_Valeur_Noeud_XML
 
         Using frm As New Obtenir_Valeur_Noeud_XML_Form
             frm.Tools = Tools
-            If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If frm.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Me.UseCustomVBCode = frm.CodeEditor_Used
                 ' The editor text is stored even when custom code is off, so Modify can show it
                 ' again.
@@ -78,7 +78,7 @@ Public Class Obtenir_Valeur_Noeud_XML
             End If
             output.Close()
             frm.CodeEditor_Text = output.ToString()
-            If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If frm.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Me.UseCustomVBCode = frm.CodeEditor_Used
                 Me.CustomVBCode = New System.CodeDom.CodeSnippetStatement(frm.CodeEditor_Text)
                 Me.Param1 = frm.Param1

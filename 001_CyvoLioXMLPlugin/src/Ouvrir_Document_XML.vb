@@ -150,7 +150,7 @@ Imports System.CodeDom
         RM = New System.Resources.ResourceManager("CyvoLio.XMLPlugin.Ouvrir_Document_XML", _
                                                  GetType(Ouvrir_Document_XML).Assembly)
         '-----------------------------------------------------------------------------------------------
-        If errorToResole.Type = Projet.Erreur.ErrorType.Build Then
+        If errorToResole.Type = Projet.Erreur.ErrorType.Error Then
             If errorToResole.ErrorNumber = "BC30452" Then
                 NbVariable = Tools.GetCurrentProjectVariableList.Count
                 NbActuelleVariable = 0

@@ -84,7 +84,7 @@ Partial Class Ouvrir_Document_XML_Form
         Me.ComboBox1.FormattingEnabled = True
         Me.ComboBox1.Name = "ComboBox1"
         Me.ComboBox1.Tools = Nothing
-        Me.ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Object
+        Me.ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.NotArrayOnly
         '
         'Ouvrir_Document_XML_Form
         '

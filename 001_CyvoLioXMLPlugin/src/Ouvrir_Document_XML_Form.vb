@@ -37,13 +37,13 @@ Public Class Ouvrir_Document_XML_Form
             End If
             .Param1 = .Texte_Message_ActionTextBox.Text
             .Param2 = .ComboBox1.GetSelectedVariableName
-            .DialogResult = Windows.Forms.DialogResult.OK
+            .DialogResult = System.Windows.Forms.DialogResult.OK
             .Close()
         End With
     End Sub
 
     Private Sub FonctionForm_OnCancelButtonClicked(sender As System.Object, e As System.EventArgs) Handles Me.OnCancelButtonClicked
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

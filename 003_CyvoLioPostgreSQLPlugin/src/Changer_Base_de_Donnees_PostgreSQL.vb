@@ -118,7 +118,7 @@ Imports System.Threading
         Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture
         RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Changer_Base_de_Donnees_PostgreSQL", GetType(Changer_Base_de_Donnees_PostgreSQL).Assembly)
 
-        If errorToResole.Type = Erreur.ErrorType.VB Then
+        If errorToResole.Type = Erreur.ErrorType.Error Then
             Select Case errorToResole.ErrorNumber
                 ' This error is only explained. Returning False leaves it unresolved.
                 Case "BC30311"  'Failed to convert value type to variable type

@@ -14,7 +14,7 @@ Public Class Changer_Base_de_Donnees_PostgreSQL_Designer
     End Sub
     Private Sub ActivityDesigner_Loaded(sender As System.Object, e As RoutedEventArgs) Handles MyBase.Loaded
         System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture
-        RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Changer_Base_de_Donnees_PostgreSQL", GetType(Changer_Base_de_Donnees_PostgreSQL).Assembly)
+        RM = New System.Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Changer_Base_de_Donnees_PostgreSQL", GetType(Changer_Base_de_Donnees_PostgreSQL).Assembly)
 
         Label1.Content = RM.GetString("Designer_Text")
         Label2.Content = RM.GetString("Designer_Text2")

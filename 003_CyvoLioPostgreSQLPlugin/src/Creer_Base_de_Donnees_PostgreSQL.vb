@@ -52,7 +52,7 @@ Imports CyvoLio.SZVB
         Using f As New Creer_Base_de_Donnees_PostgreSQL_Form
             f.Tools = Tools
 
-            If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If f.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = f.CodeEditor_Used
                 ' The editor text is stored even when custom code is off, so Modify can show it
                 ' again.
@@ -83,7 +83,7 @@ Imports CyvoLio.SZVB
             w.Close()
             f.CodeEditor_Text = w.ToString
 
-            If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If f.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = f.CodeEditor_Used
                 CustomVBCode = New CodeDom.CodeSnippetStatement(f.CodeEditor_Text)
                 Param1 = f.Param1
@@ -123,7 +123,7 @@ Imports CyvoLio.SZVB
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New System.Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Creer_Base_de_Donnees_PostgreSQL", GetType(Creer_Base_de_Donnees_PostgreSQL).Assembly)
 
-        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Compilation Then
+        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
             If errorToResole.ErrorNumber = "BC30311" Then
                 ' BC30311 is a type conversion error. It is only explained here, nothing is
                 ' changed, so this returns False.

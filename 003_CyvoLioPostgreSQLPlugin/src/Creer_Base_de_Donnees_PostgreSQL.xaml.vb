@@ -43,13 +43,13 @@ Public Class Creer_Base_de_Donnees_PostgreSQL_Form
 
         F.Param1 = F.Boutons_ComboBox.GetSelectedVariableName
         F.Param2 = F.ActionTextBox1.Text
-        F.DialogResult = Windows.Forms.DialogResult.OK
+        F.DialogResult = System.Windows.Forms.DialogResult.OK
         F.Close()
         F = Nothing
     End Sub
 
     Private Sub FonctionForm_OnCancelButtonClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.OnCancelButtonClicked
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

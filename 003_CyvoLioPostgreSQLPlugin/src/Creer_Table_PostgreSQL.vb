@@ -58,7 +58,7 @@ Public Class Creer_Table_PostgreSQL
         RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Creer_Table_PostgreSQL", GetType(Creer_Table_PostgreSQL).Assembly)
         Using form As New Creer_Table_PostgreSQL_Form()
             form.Tools = Me.Tools
-            If form.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If form.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Me.UseCustomVBCode = form.CodeEditor_Used
                 ' CustomVBCode is always overwritten, even when the editor is not used. GetVBCode
                 ' reads it only when UseCustomVBCode is True.
@@ -99,7 +99,7 @@ Public Class Creer_Table_PostgreSQL
             sw.Close()
             form.CodeEditor_Text = sw.ToString
             'Affichage du form :
-            If form.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If form.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 Me.UseCustomVBCode = form.CodeEditor_Used
                 Me.CustomVBCode = New CodeDom.CodeSnippetStatement(form.CodeEditor_Text)
 
@@ -180,7 +180,7 @@ Public Class Creer_Table_PostgreSQL
         ' default.
         If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.[Error] Then
             If errorToResole.ErrorNumber = "BC30311" Then 'Type incompatible : 'x' en 'y'. 
-                errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30311"), Param1)
+                errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30311"), Param2)
                 errorToResole.ErrorSolutionExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30311"))
                 ' This error is only explained, not resolved, so False is returned.
                 Return False
@@ -188,18 +188,18 @@ Public Class Creer_Table_PostgreSQL
                 'Vérifier qu'elle n'existe pas dans le projet
                 Dim b As Boolean
                 For Each variable In Tools.GetCurrentProjectVariableList()
-                    If variable.Name = Param1 Then
+                    If variable.Name = Param2 Then
                         b = True
                     End If
                 Next
-                ' Param1 is added as a project variable only when no existing variable has that
+                ' Param2 is added as a project variable only when no existing variable has that
                 ' name, so repeated calls add no duplicate.
                 If Not b Then
                     'La créer si elle n'existe pas
-                    Tools.GetCurrentProjectVariableList().Add(New SZVB.Projet.Variable(Param1, False, Nothing, Nothing, False))
+                    Tools.GetCurrentProjectVariableList().Add(New SZVB.Projet.Variable(Param2, False, Nothing, Nothing, False))
                 End If
-                errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30451"), Param1)
-                errorToResole.ErrorSolutionExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30451"), Param1)
+                errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30451"), Param2)
+                errorToResole.ErrorSolutionExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30451"), Param2)
                 Return True
             Else
                 Return False

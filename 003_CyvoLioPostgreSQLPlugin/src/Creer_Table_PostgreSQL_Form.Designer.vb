@@ -61,7 +61,7 @@ Partial Class Creer_Table_PostgreSQL_Form
         Me.Boutons_ComboBox.FormattingEnabled = True
         Me.Boutons_ComboBox.Name = "Boutons_ComboBox"
         Me.Boutons_ComboBox.Tools = Nothing
-        Me.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.[Long]
+        Me.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.NotArrayOnly
         '
         'Label1
         '

@@ -133,7 +133,7 @@ Imports CyvoLio.SZVB
         System.Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture
         Variables.RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Liste_Base_de_Donnees_PostgreSQL", GetType(Liste_Base_de_Donnees_PostgreSQL).Assembly)
 
-        If errorToResole.Type = CyvoLio.SZVB.Projet.Erreur.ErrorType.BUILD Then
+        If errorToResole.Type = CyvoLio.SZVB.Projet.Erreur.ErrorType.Error Then
             ' BC30311: the result cannot be converted to the type of Param1. This is only
             ' explained, not corrected, hence False.
             If errorToResole.ErrorNumber = "BC30311" Then

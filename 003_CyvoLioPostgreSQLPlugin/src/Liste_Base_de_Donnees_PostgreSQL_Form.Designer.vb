@@ -49,7 +49,7 @@ Partial Class Liste_Base_de_Donnees_PostgreSQL_Form
         Me.Boutons_ComboBox.FormattingEnabled = True
         Me.Boutons_ComboBox.Name = "Boutons_ComboBox"
         Me.Boutons_ComboBox.Tools = Nothing
-        Me.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Text
+        Me.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.ArrayOnly
         '
         'Label1
         '
@@ -60,7 +60,7 @@ Partial Class Liste_Base_de_Donnees_PostgreSQL_Form
         '
         resources.ApplyResources(Me, "$this")
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.Icon_Windows = My.Resources.databases
+        Me.Icon_Windows = My.Resources.get_databases
         Me.Name = "Liste_Base_de_Donnees_PostgreSQL_Form"
         Me.Title = "Obtenir la description du projet"
         Me.Center_Panel.ResumeLayout(False)

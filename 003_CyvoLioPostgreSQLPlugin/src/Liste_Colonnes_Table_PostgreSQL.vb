@@ -21,7 +21,7 @@ Public Class Liste_Colonnes_Table_PostgreSQL
             .Description = Variables.RM.GetString("Description")
             .Category = Variables.RM.GetString("Category")
 
-            .ToolBoxImage = My.Resources.table_columns_list
+            .ToolBoxImage = My.Resources.get_table_columns_list
 
             ' This matches GetVBCode, which emits an assignment only when fromFunction is True.
             .CompatibleClass = False
@@ -121,7 +121,7 @@ Public Class Liste_Colonnes_Table_PostgreSQL
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         Variables.RM = New ResourceManager("CyvoLio.PostgreSQLPlugin.Liste_Colonnes_Table_PostgreSQL", GetType(Liste_Colonnes_Table_PostgreSQL).Assembly)
 
-        If errorToResole.Type = CyvoLio.SZVB.Projet.Erreur.ErrorType.Code Then
+        If errorToResole.Type = CyvoLio.SZVB.Projet.Erreur.ErrorType.Error Then
             ' A conversion error cannot be repaired here. It gets an explanation only, and False
             ' reports it as unresolved.
             If errorToResole.ErrorNumber = ErrorVariableUnknow Then

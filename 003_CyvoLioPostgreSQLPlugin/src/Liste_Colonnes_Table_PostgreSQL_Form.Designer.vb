@@ -54,7 +54,7 @@ Partial Class Liste_Colonnes_Table_PostgreSQL_Form
         Me.Boutons_ComboBox.FormattingEnabled = True
         Me.Boutons_ComboBox.Name = "Boutons_ComboBox"
         Me.Boutons_ComboBox.Tools = Nothing
-        Me.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.String
+        Me.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.ArrayOnly
         '
         'Label1
         '
@@ -80,7 +80,7 @@ Partial Class Liste_Colonnes_Table_PostgreSQL_Form
         '
         resources.ApplyResources(Me, "$this")
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.Icon_Windows = My.Resources.Resources.table_columns_list
+        Me.Icon_Windows = My.Resources.Resources.get_table_columns_list
         Me.Name = "Liste_Colonnes_Table_PostgreSQL_Form"
         Me.Title = "Obtenir la description du projet"
         Me.Center_Panel.ResumeLayout(False)

@@ -64,7 +64,7 @@ Public Class Liste_Table_Base_de_Donnees_PostgreSQL
             criu.Tools = Me.Tools
 
             'If the user clicked the OK button
-            If criu.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If criu.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
                 'Save the parameters entered by the user
                 Me.UseCustomVBCode = criu.CodeEditor_Used
@@ -118,7 +118,7 @@ Public Class Liste_Table_Base_de_Donnees_PostgreSQL
             criu.CodeEditor_Text = writer.ToString()
 
             'If the user clicked the OK button
-            If criu.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If criu.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
                 'Save the parameters entered by the user
                 Me.UseCustomVBCode = criu.CodeEditor_Used
@@ -175,7 +175,7 @@ Public Class Liste_Table_Base_de_Donnees_PostgreSQL
 
         ' Non-fatal errors match neither branch and fall through, which returns False, the VB
         ' default for Boolean.
-        If errorToResole.Type = Erreur.ErrorType.Fatal Then
+        If errorToResole.Type = Erreur.ErrorType.Error Then
 
             'If the Param1 does not exist
 

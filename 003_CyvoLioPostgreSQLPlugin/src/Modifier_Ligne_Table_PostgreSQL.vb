@@ -140,7 +140,7 @@ Public Class Modifier_Ligne_Table_PostgreSQL
 
 		' Errors that are not compilation errors fall through and return False, the default
 		' value.
-		If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Compilation Then
+		If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
 			If errorToResole.ErrorNumber = "BC30311" Then
 				'----
 				' Explications de l'erreur

@@ -66,7 +66,7 @@ Partial Class Modifier_Ligne_Table_PostgreSQL_Form
         Me.Boutons_ComboBox.FormattingEnabled = True
         Me.Boutons_ComboBox.Name = "Boutons_ComboBox"
         Me.Boutons_ComboBox.Tools = Nothing
-        Me.Boutons_ComboBox.VariablesToShow = Plugins4.VariablesComboBox.VariableType.StringVariables
+        Me.Boutons_ComboBox.VariablesToShow = Plugins4.VariablesComboBox.VariableType.NotArrayOnly
         '
         'Label1
         '

@@ -23,7 +23,7 @@ Public Class Nombre_Colonnes_Table_PostgreSQL
             .DisplayName = RM.GetString("DisplayName") 'Je recupere le nom de l'action dans les ressources.
             .Description = RM.GetString("Description") 'Je recupere la description de l'action dans les ressources.
             .Category = RM.GetString("Category") 'Je recupere la categorie de l'action dans les ressources.
-            .ToolBoxImage = My.Resources.table_columns_list
+            .ToolBoxImage = My.Resources.get_table_columns_list
             .CompatibleClass = False
             .CompatibleFonctions = True
             .FileHelp = RM.GetString("Help_File") 'Je defini le fichier d'aide de l'action.
@@ -135,7 +135,7 @@ Public Class Nombre_Colonnes_Table_PostgreSQL
         RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Nombre_Colonnes_Table_PostgreSQL", GetType(Nombre_Colonnes_Table_PostgreSQL).Assembly)
 
 
-        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Erreur Then
+        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
 
             If errorToResole.ErrorNumber = "BC30311" Then
                 errorToResole.ErrorExplain = String.Format((Globalization.CultureInfo.InvariantCulture), RM.GetString("Error_Explain_BC30311"), {Param1})

@@ -120,7 +120,7 @@ Public Class Nombre_Elements_Table_PostgreSQL
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New System.Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Nombre_Elements_Table_PostgreSQL", GetType(Nombre_Elements_Table_PostgreSQL).Assembly)
         ' Errors that are not VB code errors reach End Function and return the default False.
-        If errorToResole.Type = Erreur.ErrorType.VB_Code Then
+        If errorToResole.Type = Erreur.ErrorType.Error Then
 
             ' BC30311 (value cannot be converted) is only explained; returning False marks it
             ' unresolved.

@@ -80,7 +80,7 @@ Partial Class Nombre_Elements_Table_PostgreSQL_Form
         '
         resources.ApplyResources(Me, "$this")
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.Icon_Windows = Global.CyvoLio.PostgreSQLPlugin.My.Resources.Resources.table_rows
+        Me.Icon_Windows = Global.CyvoLio.PostgreSQLPlugin.My.Resources.Resources.get_table_rows
         Me.Name = "Nombre_Elements_Table_PostgreSQL_Form"
         Me.Title = "Obtenir la description du projet"
         Me.Center_Panel.ResumeLayout(False)

@@ -46,7 +46,7 @@ Public Class Nombre_Elements_Table_PostgreSQL_Form
             .Param2 = .ActionTextBox1.Text
 
             ' DialogResult is set before Close so the caller's ShowDialog sees OK.
-            .DialogResult = Windows.Forms.DialogResult.OK
+            .DialogResult = System.Windows.Forms.DialogResult.OK
             .Close()
 
         End With
@@ -55,7 +55,7 @@ Public Class Nombre_Elements_Table_PostgreSQL_Form
     'Evenement lorsque l'on clique a la fin sur Cancel.
     Private Sub FonctionForm_OnCancelButtonClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.OnCancelButtonClicked
 
-        DialogResult = Windows.Forms.DialogResult.Cancel
+        DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
 
     End Sub

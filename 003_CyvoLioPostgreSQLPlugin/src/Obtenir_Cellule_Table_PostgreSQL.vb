@@ -44,7 +44,7 @@ Public Class Obtenir_Cellule_Table_PostgreSQL
             frm.Tools = Tools
             ' Param1 to Param4 and the custom code are copied only on OK; Cancel returns False and
             ' leaves the action as it was.
-            If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If frm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = frm.CodeEditor_Used
                 ' The editor text is kept even when the editor is not used, but GetVBCode returns
                 ' it only while UseCustomVBCode is True.
@@ -82,7 +82,7 @@ Public Class Obtenir_Cellule_Table_PostgreSQL
             End If
             writer.Close()
             frm.CodeEditor_Text = writer.ToString
-            If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If frm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = frm.CodeEditor_Used
                 CustomVBCode = New CodeDom.CodeSnippetStatement(frm.CodeEditor_Text)
                 Param1 = frm.Param1
@@ -120,7 +120,7 @@ Public Class Obtenir_Cellule_Table_PostgreSQL
         Dim errorcolumn As Integer = 0
         Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         Variables.RM = New ResourceManager("CyvoLio.PostgreSQLPlugin.Obtenir_Cellule_Table_PostgreSQL", GetType(Obtenir_Cellule_Table_PostgreSQL).Assembly)
-        If errorToResole.Type = Erreur.ErrorType.VB Then
+        If errorToResole.Type = Erreur.ErrorType.Error Then
             ' BC30311 only gets an explanation, and False is returned.
             If errorToResole.ErrorNumber = "BC30311" Then
                 errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30311"), {Param1})

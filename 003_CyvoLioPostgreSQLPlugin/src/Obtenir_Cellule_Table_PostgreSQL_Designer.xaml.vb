@@ -17,7 +17,7 @@ Public Class Obtenir_Cellule_Table_PostgreSQL_Designer
         End If
     End Sub
 
-    Private Sub ActivityDesigner_Loaded(sender As Object, e As Windows.RoutedEventArgs) Handles Me.Loaded
+    Private Sub ActivityDesigner_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         Variables.RM = New ResourceManager("CyvoLio.PostgreSQLPlugin.Obtenir_Cellule_Table_PostgreSQL", GetType(Obtenir_Cellule_Table_PostgreSQL).Assembly)
         Label1.Content = RM.GetString("Designer_Text")

@@ -62,7 +62,7 @@ Partial Class Obtenir_Cellule_Table_PostgreSQL_Form
         Me.Boutons_ComboBox.FormattingEnabled = True
         Me.Boutons_ComboBox.Name = "Boutons_ComboBox"
         Me.Boutons_ComboBox.Tools = Nothing
-        Me.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.VariableWithoutChoice
+        Me.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.NotArrayOnly
         '
         'Label1
         '
@@ -118,7 +118,7 @@ Partial Class Obtenir_Cellule_Table_PostgreSQL_Form
         '
         resources.ApplyResources(Me, "$this")
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.Icon_Windows = My.Resources.Resources.table_cell
+        Me.Icon_Windows = My.Resources.Resources.get_table_cell
         Me.Name = "Obtenir_Cellule_Table_PostgreSQL_Form"
         Me.Title = "Obtenir la description du projet"
         Me.Center_Panel.ResumeLayout(False)

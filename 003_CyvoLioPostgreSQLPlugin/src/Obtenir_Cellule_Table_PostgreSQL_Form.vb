@@ -45,7 +45,7 @@ Public Class Obtenir_Cellule_Table_PostgreSQL_Form
             Param2 = ActionTextBox1.Text
             Param3 = ActionTextBox2.Text
             Param4 = ActionTextBox3.Text
-            Me.DialogResult = Windows.Forms.DialogResult.OK
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
         Else
             MsgBox(Variables.RM.GetString("Formulaire_Incomplet"), MsgBoxStyle.Exclamation)
@@ -53,7 +53,7 @@ Public Class Obtenir_Cellule_Table_PostgreSQL_Form
     End Sub
 
     Private Sub FonctionForm_OnCancelButtonClicked(ByVal sender As Object, ByVal e As EventArgs) Handles Me.OnCancelButtonClicked
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 
@@ -98,10 +98,10 @@ Public Class Obtenir_Cellule_Table_PostgreSQL_Form
                                     ActionTextBox1.Text = CType(NCPOb1.Parameters(0), CodeDom.CodePrimitiveExpression).Value
                                 End If
                                 If TypeOf NCPOb1.Parameters(1) Is CodeDom.CodePrimitiveExpression Then
-                                    ActionTextBox2.Text = CType(NCPOb1.Parameters(1), CodeDom.CodePrimitiveExpression).Value
+                                    ActionTextBox3.Text = CType(NCPOb1.Parameters(1), CodeDom.CodePrimitiveExpression).Value
                                 End If
                                 If TypeOf NCPOb1.Parameters(2) Is CodeDom.CodePrimitiveExpression Then
-                                    ActionTextBox3.Text = CType(NCPOb1.Parameters(2), CodeDom.CodePrimitiveExpression).Value
+                                    ActionTextBox2.Text = CType(NCPOb1.Parameters(2), CodeDom.CodePrimitiveExpression).Value
                                 End If
                                 ' The variable is selected only when the left side is a plain
                                 ' variable reference.

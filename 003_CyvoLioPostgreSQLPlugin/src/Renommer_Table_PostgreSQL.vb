@@ -143,7 +143,7 @@ Public Class Renommer_Table_PostgreSQL
         Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         Variables.RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Renommer_Table_PostgreSQL", Reflection.Assembly.GetExecutingAssembly())
 
-        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.VBError Then
+        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
             ' For BC30311 only explanation text is filled in, and False is returned.
             If errorToResole.ErrorNumber = "BC30311" Then
                 errorToResole.ErrorExplain = String.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), Param1)

@@ -140,7 +140,7 @@ Public Class Requete_PostgreSQL
 
 
         Select Case errorToResole.Type
-            Case Erreur.ErrorType.Compilation   'Erreur de compilation
+            Case Erreur.ErrorType.Error   'Erreur de compilation
                 Select Case errorToResole.ErrorNumber
                     Case "BC30311"  'Le texte a été trouvé, mais il était d'un type incompatible
                         ' The template text follows the UI culture. InvariantCulture only affects

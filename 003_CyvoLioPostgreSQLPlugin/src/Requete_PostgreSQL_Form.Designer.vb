@@ -54,7 +54,7 @@ Partial Class Requete_PostgreSQL_Form
         Me.Boutons_ComboBox.FormattingEnabled = True
         Me.Boutons_ComboBox.Name = "Boutons_ComboBox"
         Me.Boutons_ComboBox.Tools = Nothing
-        Me.Boutons_ComboBox.VariablesToShow = Plugins4.VariablesComboBox.VariableType.Texte
+        Me.Boutons_ComboBox.VariablesToShow = Plugins4.VariablesComboBox.VariableType.ArrayOnly
         '
         'Label1
         '

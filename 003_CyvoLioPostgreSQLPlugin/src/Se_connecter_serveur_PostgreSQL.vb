@@ -64,7 +64,7 @@ Imports System.Activities.Presentation
             'On transfert les données utiles du projet
             F.Tools = Tools
 
-            If F.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If F.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 
                 ' The snippet is stored even when the editor is not used, so its text is still
                 ' there for a later Modify.
@@ -133,7 +133,7 @@ Imports System.Activities.Presentation
             End If
             sw.Close()
             F.CodeEditor_Text = sw.ToString
-            If F.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If F.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 
                 Me.UseCustomVBCode = F.CodeEditor_Used
 
@@ -216,7 +216,7 @@ Imports System.Activities.Presentation
 
         RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Se_connecter_serveur_PostgreSQL", GetType(Se_connecter_serveur_PostgreSQL).Assembly)
 
-        If errorToResole.Type = Projet.Erreur.ErrorType.Vb_error Then
+        If errorToResole.Type = Projet.Erreur.ErrorType.Error Then
             'Traitement des erreurs spécifiques pour cette action
             If errorToResole.ErrorNumber = "BC30456" Then
                 'BC30456 : Le module CyvoLio.PostgreSQLPlugin n'a pas de membre appelé 'Connect_PostgreSQL'

@@ -128,7 +128,7 @@ Public Class Statut_PostgreSQL
         Dim NumberOfEOInClasse As Integer = 0
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Statut_PostgreSQL", GetType(Statut_PostgreSQL).Assembly) 'Definition de la ressource localisation
-        If errorToResole.Type = ErrorType.Type_Error Then 'Si l'erreur est une erreur de traduction
+        If errorToResole.Type = ErrorType.Error Then 'Si l'erreur est une erreur de traduction
             ' Nothing is changed automatically for this error; only the explanation is filled in.
             If errorToResole.ErrorNumber = "BC30311" Then 'Si l'erreur est de type variable non initialisée
                 errorToResole.ErrorExplain = String.Format(System.Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30311"), Param1)

@@ -12,7 +12,7 @@ Partial Public Class Statut_PostgreSQL_Designer
         End If
     End Sub
 
-    Private Sub ActivityDesigner_Loaded(sender As Object, e As Windows.RoutedEventArgs) Handles Me.Loaded
+    Private Sub ActivityDesigner_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         ' The culture is set before the ResourceManager is created so the labels load in the
         ' plugin's current language.
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture

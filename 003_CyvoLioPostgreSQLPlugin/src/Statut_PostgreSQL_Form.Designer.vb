@@ -49,7 +49,7 @@ Partial Class Statut_PostgreSQL_Form
         Me.Boutons_ComboBox.FormattingEnabled = true
         Me.Boutons_ComboBox.Name = "Boutons_ComboBox"
         Me.Boutons_ComboBox.Tools = Nothing
-        Me.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.MultiLineVariablesOnly
+        Me.Boutons_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.NotArrayOnly
         '
         'Label1
         '

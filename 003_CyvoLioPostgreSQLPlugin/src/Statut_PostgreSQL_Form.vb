@@ -30,13 +30,13 @@ Public Class Statut_PostgreSQL_Form
                 Exit Sub
             End If
             .Param1 = .Boutons_ComboBox.GetSelectedVariableName
-            .DialogResult = Windows.Forms.DialogResult.OK
+            .DialogResult = System.Windows.Forms.DialogResult.OK
             .Close()
         End With
     End Sub
 
     Private Sub FonctionForm_OnCancelButtonClicked(sender As Object, e As EventArgs) Handles Me.OnCancelButtonClicked
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 
@@ -50,7 +50,7 @@ Public Class Statut_PostgreSQL_Form
         Dim writer As New StringWriter()
         Dim prov As CodeDomProvider = CodeDomProvider.CreateProvider("VB")
         ' This only fills the editor text; Param1 and the dialog result are not changed here.
-        prov.GenerateCodeFromStatement(New CodeDom.CodeAssignStatement(New CodeDom.CodeVariableReferenceExpression(Boutons_ComboBox.GetSelectedVariableName()), New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.Disconnect_PostgreSQL()")), writer, New CodeGeneratorOptions())
+        prov.GenerateCodeFromStatement(New CodeDom.CodeAssignStatement(New CodeDom.CodeVariableReferenceExpression(Boutons_ComboBox.GetSelectedVariableName()), New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.GetConnectStatus_PostgreSQL()")), writer, New CodeGeneratorOptions())
         writer.Close()
         Me.CodeEditor_Text = writer.ToString
     End Sub

@@ -49,7 +49,7 @@ Public Class Supprimer_Ligne_Table_PostgreSQL : Inherits Action
 
         Using frm As New Supprimer_Ligne_Table_PostgreSQL_Form
             frm.Tools = Tools
-            If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If frm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 ' The snippet is stored even when the editor is not used. GetVBCode returns it
                 ' only while UseCustomVBCode is True.
                 UseCustomVBCode = frm.CodeEditor_Used
@@ -89,7 +89,7 @@ Public Class Supprimer_Ligne_Table_PostgreSQL : Inherits Action
             CodeText.Close()
             frm.CodeEditor_Text = CodeText.ToString
             ' On Cancel, every field keeps its earlier value.
-            If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If frm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = frm.CodeEditor_Used
                 CustomVBCode = New System.CodeDom.CodeSnippetStatement(frm.CodeEditor_Text)
 
@@ -136,7 +136,7 @@ Public Class Supprimer_Ligne_Table_PostgreSQL : Inherits Action
         RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Supprimer_Ligne_Table_PostgreSQL", GetType(Supprimer_Ligne_Table_PostgreSQL).Assembly)
 
         ' Errors that are not VB errors return ISOK, which is never set, so the result is False.
-        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.VB Then
+        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
             If errorToResole.ErrorNumber = "BC30311" Then
                 errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30311"), Param1)
                 errorToResole.ErrorSolutionExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30311"))

@@ -139,7 +139,7 @@ Public Class Supprimer_Table_PostgreSQL
 
         Variables.RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Supprimer_Table_PostgreSQL", GetType(Supprimer_Table_PostgreSQL).Assembly)
 
-        If errorToResole.Type = Projet.Erreur.ErrorType.VB Then
+        If errorToResole.Type = Projet.Erreur.ErrorType.Error Then
             ' BC30311 is a type conversion error: only an explanation is given, nothing is
             ' changed, so False is returned.
             If errorToResole.ErrorNumber = "BC30311" Then

@@ -77,7 +77,7 @@ Partial Class Afficher_Un_Message_Form
         Me.Variable_ComboBox.Name = "Variable_ComboBox"
         Me.Variable_ComboBox.Tools = Nothing
         Me.ToolTip1.SetToolTip(Me.Variable_ComboBox, resources.GetString("Variable_ComboBox.ToolTip"))
-        Me.Variable_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.TextVariables
+        Me.Variable_ComboBox.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.NotArrayOnly
         '
         'Label5
         '

@@ -161,8 +161,8 @@ Public Class Ajouter_Commande_Volet
         Thread.CurrentThread.CurrentUICulture = CurrentCulture
         RM = New ResourceManager("CyvoLio.WinRTPlugin.Ajouter_Commande_Volet", GetType(Ajouter_Commande_Volet).Assembly)
 
-        ' Errors that are not BC reach End Function and return False.
-        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.BC Then
+        ' Errors of another type than Error reach End Function and return False.
+        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
             If errorToResole.ErrorNumber = "BC30452" Then 'Operator '&' is not defined for type 'String' and 'Integer'. You don't put correctly your variable in the code.
                 'Delete all fantome variable
                 total_var_number = Tools.GetCurrentProjectVariableList.Count

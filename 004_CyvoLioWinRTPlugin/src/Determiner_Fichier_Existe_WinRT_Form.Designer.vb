@@ -74,7 +74,7 @@ Partial Class Determiner_Fichier_Existe_WinRT_Form
         Me.ComboBox1.FormattingEnabled = True
         Me.ComboBox1.Name = "ComboBox1"
         Me.ComboBox1.Tools = Nothing
-        Me.ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.Booleans_Only
+        Me.ComboBox1.VariablesToShow = CyvoLio.Plugins4.VariablesComboBox.VariableType.NotArrayOnly
         '
         'Determiner_Fichier_Existe_WinRT_Form
         '

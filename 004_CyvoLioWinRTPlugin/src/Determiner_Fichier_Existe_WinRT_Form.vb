@@ -39,13 +39,13 @@ Public Class Determiner_Fichier_Existe_WinRT_Form
             .Param1 = .Texte_Message_ActionTextBox.Text
             .Param2 = .ComboBox1.GetSelectedVariableName
 
-            .DialogResult = Windows.Forms.DialogResult.OK
+            .DialogResult = System.Windows.Forms.DialogResult.OK
             .Close()
         End With
     End Sub
 
     Private Sub FonctionForm_OnCancelButtonClicked(sender As Object, e As EventArgs) Handles Me.OnCancelButtonClicked
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

@@ -153,7 +153,7 @@ Public Class MediaElement_Pause
         Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         Variables.RM = New ResourceManager("CyvoLio.WinRTPlugin.MediaElement_Pause", GetType(MediaElement_Pause).Assembly)
 
-        If errorToResole.Type = Erreur.ErrorType.Erreur Then
+        If errorToResole.Type = Erreur.ErrorType.Error Then
 
             'Objet invalide
             If errorToResole.ErrorNumber = "BC30456" Then

@@ -7,7 +7,7 @@ Public Class MediaElement_Pause_Form
     ''' </summary>
     Private Sub FonctionForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         Me.CancelButtonText = RM.GetString("CancelButtonText")
-        Me.Title = RM.GetString("DisPauseName")
+        Me.Title = RM.GetString("DisplayName")
         Me.Help_File = RM.GetString("Help_File")
         Me.ParseCode_Button_Visible = True
         Me.WindowsComboBox1.Tools = Me.Tools

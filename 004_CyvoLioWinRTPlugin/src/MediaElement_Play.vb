@@ -127,7 +127,7 @@ Public Class MediaElement_Play
 
         ' Only error BC30456 gets an explanation, with Param1 inserted into the message. Both
         ' error branches return False.
-        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Erreur Then
+        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
             If errorToResole.ErrorNumber = "BC30456" Then
                 errorToResole.ErrorExplain = String.Format(Global.System.Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30456"), Param1)
                 errorToResole.ErrorSolutionExplain = String.Format(Global.System.Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Solution_Explain_BC30456"))

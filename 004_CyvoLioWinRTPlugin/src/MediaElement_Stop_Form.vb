@@ -9,7 +9,7 @@ Public Class MediaElement_Stop_Form
     Private Sub FonctionForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         With Me
             .CancelButtonText = RM.GetString("CancelButtonText")
-            .Title = RM.GetString("DisStopName")
+            .Title = RM.GetString("DisplayName")
             .Help_File = RM.GetString("Help_File")
 
             .ParseCode_Button_Visible = True

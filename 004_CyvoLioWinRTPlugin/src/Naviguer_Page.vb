@@ -49,6 +49,7 @@ Public Class Naviguer_Page
 				Me.Param2 = Frm.Param2
 				Me.Param3 = Frm.Param3
 				Me.Param4 = Frm.Param4
+				Me.Param5 = Frm.Param5
 				Return True
 			Else
 				Return False
@@ -68,6 +69,7 @@ Public Class Naviguer_Page
 			Frm.Param2 = Me.Param2
 			Frm.Param3 = Me.Param3
 			Frm.Param4 = Me.Param4
+			Frm.Param5 = Me.Param5
 			Frm.CodeEditor_Shown = Me.UseCustomVBCode
 			Frm.CodeEditor_Used = Me.UseCustomVBCode
 
@@ -87,6 +89,7 @@ Public Class Naviguer_Page
 				Me.Param2 = Frm.Param2
 				Me.Param3 = Frm.Param3
 				Me.Param4 = Frm.Param4
+				Me.Param5 = Frm.Param5
 				Return True
 			Else
 				Return False

@@ -161,7 +161,7 @@ Public Class Ouvrir_URL_Navigateur
 
     ''' <summary>
     ''' Returns True when it has handled the error and filled in the explanation texts. Any other
-    ''' exception number returns False. A non-exception error type reaches End Function and returns
+    ''' error number returns False. An error of another type than Error reaches End Function and returns
     ''' False, the default Boolean value.
     ''' </summary>
     Public Overrides Function ResolveError(errorToResole As SZVB.Projet.Erreur, e As EventArgs) As Boolean
@@ -170,7 +170,7 @@ Public Class Ouvrir_URL_Navigateur
         RM = New System.Resources.ResourceManager("CyvoLio.WinRTPlugin.Ouvrir_URL_Navigateur", GetType(Ouvrir_URL_Navigateur).Assembly)
 
 
-        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Exception Then
+        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
 
             ' Strips every %(VARIABLE=name)% token that refers to an array variable from both
             ' parameters.

@@ -79,7 +79,7 @@ Partial Class Ouvrir_URL_Navigateur_Form
         Me.VariablesComboBox1.Name = "VariablesComboBox1"
         Me.VariablesComboBox1.Tools = Nothing
         Me.ToolTip1.SetToolTip(Me.VariablesComboBox1, resources.GetString("VariablesComboBox1.ToolTip"))
-        Me.VariablesComboBox1.VariablesToShow = Plugins4.VariablesComboBox.VariableType.NumericString
+        Me.VariablesComboBox1.VariablesToShow = Plugins4.VariablesComboBox.VariableType.NotArrayOnly
         '
         'Ouvrir_URL_Navigateur_Form
         '

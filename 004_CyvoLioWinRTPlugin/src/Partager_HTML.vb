@@ -39,7 +39,7 @@ Public Class Partager_HTML
             .CompatibleClass = False
             .CompatibleFonctions = True
             .FileHelp = RM.GetString("Help_File")
-            .TargetCompatibility = Plugins4.Action.Compatibility.RT
+            .TargetCompatibility = Plugins4.Action.Compatibility.WinRT
             .Voice_Recognition_Dictionary.Add(RM.GetString("Dictionary1"))
             .Voice_Recognition_Dictionary.Add(RM.GetString("Dictionary2"))
             .Voice_Recognition_Expressions_Dictionary.Add(RM.GetString("DictionaryExpression1"))
@@ -137,13 +137,13 @@ Public Class Partager_HTML
         Dim nbrevariablestest As Integer = Nothing
         Dim nbredeboucle As Integer = Nothing
 
-        If errorToResole.Type = Erreur.ErrorType.Compilation Then
+        If errorToResole.Type = Erreur.ErrorType.Error Then
             ' For BC30452, every %(VARIABLE=name)% placeholder that names an array variable is
             ' removed. For example, "Hi %(VARIABLE=Tab)%" with Tab an array becomes "Hi ".
             If errorToResole.ErrorNumber = "BC30452" Then
                 nbrevariablestest = Tools.GetCurrentProjectVariableList.Count
                 nbredeboucle = 0
-                For Each variable As Variable In Tools.GetCurrentProjectVariableList
+                For Each variable As SZVB.Projet.Variable In Tools.GetCurrentProjectVariableList
                     If variable.Array = True Then
                         ' Comparing with Nothing also treats an empty string as missing.
                         If Param1 <> Nothing Then

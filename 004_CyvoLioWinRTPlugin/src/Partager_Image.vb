@@ -25,7 +25,7 @@ Public Class Partager_Image
         CompatibleClass = False
         CompatibleFonctions = True
         FileHelp = RM.GetString("Help_File")
-        TargetCompatibility = Compatibility.Windows_Runtime_Env_Computer
+        TargetCompatibility = Compatibility.WinRT
         ClassCode = "CyvoLio.WinRTPlugin.Partager_Image.vb"
 
         ' Voice recognition words come from the same resources, so they follow the same culture.
@@ -56,7 +56,7 @@ Public Class Partager_Image
             MonForm.Async_CheckBox_Visible = True
             ' A new action defaults to the awaited call; the user can untick it in the dialog.
             MonForm.Async_CheckBox_Checked = True
-            If MonForm.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If MonForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 'Lier les propriétés du formulaire aux propriétés de l'action
                 UseCustomVBCode = MonForm.CodeEditor_Used
                 ' The editor text is always stored, even when CodeEditor_Used is False. GetVBCode
@@ -98,7 +98,7 @@ Public Class Partager_Image
             End If
             sw.Close()
             MonForm.CodeEditor_Text = sw.ToString
-            If MonForm.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If MonForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 'Lier les propriétés du formulaire aux propriétés de l'action
                 UseCustomVBCode = MonForm.CodeEditor_Used
                 CustomVBCode = New CodeDom.CodeSnippetStatement(MonForm.CodeEditor_Text)
@@ -143,7 +143,7 @@ Public Class Partager_Image
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New Resources.ResourceManager("CyvoLio.WinRTPlugin.Partager_Image", GetType(Partager_Image).Assembly)
 
-        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.compilationerror Then
+        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
             ' For BC30452, every %(VARIABLE=name)% marker naming an array variable is cut out of
             ' Param1. For example, "%(VARIABLE=tab)%.jpg" with tab an array becomes ".jpg".
             If errorToResole.ErrorNumber = "BC30452" Then

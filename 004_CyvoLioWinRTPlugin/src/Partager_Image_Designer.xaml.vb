@@ -23,7 +23,7 @@ Partial Public Class Partager_Image_Designer
     ''' </summary>
     Private Sub ActivityDesigner_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
-        RM = New Resources.ResourceManager("CyvoLio.WinRTPlugin.Partager_Image", GetType(Partager_Image).Assembly)
+        RM = New System.Resources.ResourceManager("CyvoLio.WinRTPlugin.Partager_Image", GetType(Partager_Image).Assembly)
 
         Label1.Content = RM.GetString("Designer_Text")
         TextBlock1.Text = RM.GetString("Designer_Collaspe")

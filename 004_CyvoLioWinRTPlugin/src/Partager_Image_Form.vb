@@ -69,11 +69,11 @@ Public Class Partager_Image_Form
 
         Dim lecodeInvoke As CodeDom.CodeMethodInvokeExpression
         For Each Statement As CodeDom.CodeStatement In DirectCast(sender.Namespaces(0).Types(0).Members(0), CodeDom.CodeMemberMethod).Statements
-            If TypeOf Statement Is CodeDom.CodeExpressionStatement Then
-                If TypeOf DirectCast(Statement, CodeDom.CodeExpressionStatement).Expression Is CodeDom.CodeMethodInvokeExpression Then
+            If TypeOf Statement Is CodeDom.CodeAssignStatement Then
+                If TypeOf DirectCast(Statement, CodeDom.CodeAssignStatement).Right Is CodeDom.CodeMethodInvokeExpression Then
 
                     'Ajouter le code à la liste
-                    lecodeInvoke = DirectCast(DirectCast(Statement, CodeDom.CodeExpressionStatement).Expression, CodeDom.CodeMethodInvokeExpression)
+                    lecodeInvoke = DirectCast(DirectCast(Statement, CodeDom.CodeAssignStatement).Right, CodeDom.CodeMethodInvokeExpression)
                     ' The file name is the second argument, after e. The count check guards the
                     ' index, and only a literal is copied; if several calls match, the last one
                     ' wins.

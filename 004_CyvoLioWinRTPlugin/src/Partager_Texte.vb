@@ -39,7 +39,8 @@ Public Class Partager_Texte
             .CompatibleClass = False
             .CompatibleFonctions = True
             .FileHelp = RM.GetString("Help_File")
-            .TargetCompatibility = Plugins4.Action.Compatibility.RT
+            .TargetCompatibility = Plugins4.Action.Compatibility.WinRT
+            .ClassCode = "CyvoLio.WinRTPlugin.Partager_Texte.vb"
             .Voice_Recognition_Dictionary.Add(RM.GetString("Dictionary1"))
             .Voice_Recognition_Dictionary.Add(RM.GetString("Dictionary2"))
             .Voice_Recognition_Expressions_Dictionary.Add(RM.GetString("DictionaryExpression1"))
@@ -57,11 +58,15 @@ Public Class Partager_Texte
         If Tools.GetCurrentFunctionName = "OnShareRequested" Then
             Using Form As New Partager_Texte_Form
                 Form.Tools = Tools
+                ' A new action defaults to the awaited call; the user can untick it in the dialog.
+                Form.Async_CheckBox_Visible = True
+                Form.Async_CheckBox_Checked = True
                 If Form.ShowDialog = Global.System.Windows.Forms.DialogResult.OK Then
                     UseCustomVBCode = Form.CodeEditor_Used
                     ' The editor text is always stored, but GetVBCode uses it only when
                     ' UseCustomVBCode is True.
                     CustomVBCode = New CodeSnippetStatement(Form.CodeEditor_Text)
+                    IsAsync = Form.Async_CheckBox_Checked
                     Param1 = Form.Param1
                     Return True
                 Else
@@ -88,6 +93,8 @@ Public Class Partager_Texte
             Form.Param1 = Param1
             Form.CodeEditor_Shown = UseCustomVBCode
             Form.CodeEditor_Used = UseCustomVBCode
+            Form.Async_CheckBox_Visible = True
+            Form.Async_CheckBox_Checked = IsAsync
 
             ' The stored snippet is turned back into text for the editor. With no snippet the
             ' editor gets an empty string.
@@ -102,6 +109,7 @@ Public Class Partager_Texte
             If Form.ShowDialog = Global.System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = Form.CodeEditor_Used
                 CustomVBCode = New CodeSnippetStatement(Form.CodeEditor_Text)
+                IsAsync = Form.Async_CheckBox_Checked
                 Param1 = Form.Param1
                 Return True
             Else
@@ -121,7 +129,11 @@ Public Class Partager_Texte
         If UseCustomVBCode Then
             Return CustomVBCode
         ElseIf fromFunction Then
-            Dim codeMethode As New CodeSnippetExpression("e.Request.Data.SetText(" & Tools.TransformKeyVariables(Param1, True, True) & ")")
+            Dim awaitString As String = ""
+            If IsAsync Then awaitString = "Await "
+            ' With IsAsync True this gives: e = Await CyvoLio_WinRTPlugin.ShareText(e, X), X being
+            ' what TransformKeyVariables returns for Param1; ShareText calls e.Request.Data.SetText.
+            Dim codeMethode As New CodeSnippetExpression("e = " & awaitString & "CyvoLio_WinRTPlugin.ShareText(e, " & Tools.TransformKeyVariables(Param1, True, True) & ")")
             Return codeMethode
         End If
 
@@ -140,13 +152,13 @@ Public Class Partager_Texte
         Dim nbrevariablestest As Integer = Nothing
         Dim nbredeboucle As Integer = Nothing
 
-        If errorToResole.Type = Erreur.ErrorType.Compilation Then
+        If errorToResole.Type = Erreur.ErrorType.Error Then
             ' For BC30452, every %(VARIABLE=name)% placeholder that names an array variable is
             ' removed. For example, "Hi %(VARIABLE=Tab)%" with Tab an array becomes "Hi ".
             If errorToResole.ErrorNumber = "BC30452" Then
                 nbrevariablestest = Tools.GetCurrentProjectVariableList.Count
                 nbredeboucle = 0
-                For Each variable As Variable In Tools.GetCurrentProjectVariableList
+                For Each variable As SZVB.Projet.Variable In Tools.GetCurrentProjectVariableList
                     If variable.Array = True Then
                         ' Comparing with Nothing also treats an empty string as missing.
                         If Param1 <> Nothing Then

@@ -25,4 +25,13 @@ Public Class Partager_Texte_Designer
         ' ignored.
         AddHandler DirectCast(Me.ModelItem.GetCurrentValue(), Partager_Texte).ActionChanged, AddressOf ActionChanged
     End Sub
+
+    Private Sub TextBlock_MouseDown(sender As Object, e As System.Windows.RoutedEventArgs)
+    End Sub
+
+    Private Sub TextBlock_MouseUp(sender As Object, e As System.Windows.RoutedEventArgs)
+    End Sub
+
+    Private Sub IsEtendu_MouseUp(sender As Object, e As System.Windows.RoutedEventArgs)
+    End Sub
 End Class

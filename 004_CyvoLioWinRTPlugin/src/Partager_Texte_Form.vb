@@ -51,7 +51,8 @@ Public Class Partager_Texte_Form
         End If
 
         Dim sw As New IO.StringWriter
-        Dim snip = New CodeDom.CodeSnippetExpression("e.Request.Data.SetText(" & Tools.TransformKeyVariables(ActionTextBox1.Text, True, True) & ")")
+        Dim awaitString As String = If(Async_CheckBox_Checked, "Await ", "")
+        Dim snip = New CodeDom.CodeSnippetExpression("e = " & awaitString & "CyvoLio_WinRTPlugin.ShareText(e, " & Tools.TransformKeyVariables(ActionTextBox1.Text, True, True) & ")")
         Dim provider As CodeDom.Compiler.CodeDomProvider = CodeDom.Compiler.CodeDomProvider.CreateProvider("VB")
         provider.GenerateCodeFromExpression(snip, sw, New CodeDom.Compiler.CodeGeneratorOptions())
         sw.Close()
@@ -65,15 +66,15 @@ Public Class Partager_Texte_Form
 
         Dim lecodeInvoke As CodeDom.CodeMethodInvokeExpression
         For Each Statement As CodeDom.CodeStatement In DirectCast(sender.Namespaces(0).Types(0).Members(0), CodeDom.CodeMemberMethod).Statements
-            If TypeOf Statement Is CodeDom.CodeExpressionStatement Then
-                If TypeOf DirectCast(Statement, CodeDom.CodeExpressionStatement).Expression Is CodeDom.CodeMethodInvokeExpression Then
+            If TypeOf Statement Is CodeDom.CodeAssignStatement Then
+                If TypeOf DirectCast(Statement, CodeDom.CodeAssignStatement).Right Is CodeDom.CodeMethodInvokeExpression Then
 
                     'Ajouter le code à la liste
-                    lecodeInvoke = DirectCast(DirectCast(Statement, CodeDom.CodeExpressionStatement).Expression, CodeDom.CodeMethodInvokeExpression)
-                    ' Only a SetText call whose first argument is a literal updates the box; calls
+                    lecodeInvoke = DirectCast(DirectCast(Statement, CodeDom.CodeAssignStatement).Right, CodeDom.CodeMethodInvokeExpression)
+                    ' Only a ShareText call whose text (after e) is a literal updates the box; calls
                     ' built from variables are skipped. If several match, the last one wins.
-                    If lecodeInvoke.Method.MethodName = "SetText" AndAlso TypeOf lecodeInvoke.Parameters(0) Is CodeDom.CodePrimitiveExpression Then
-                        ActionTextBox1.Text = CStr(DirectCast(lecodeInvoke.Parameters(0), CodeDom.CodePrimitiveExpression).Value)
+                    If lecodeInvoke.Method.MethodName = "ShareText" AndAlso lecodeInvoke.Parameters.Count >= 2 AndAlso TypeOf lecodeInvoke.Parameters(1) Is CodeDom.CodePrimitiveExpression Then
+                        ActionTextBox1.Text = CStr(DirectCast(lecodeInvoke.Parameters(1), CodeDom.CodePrimitiveExpression).Value)
 
                     End If
                 End If

@@ -152,7 +152,7 @@ Public Class Partager_URL
 
     ''' <summary>
     ''' Returns True only for the compiler error numbers it explains. Any other number, or an error
-    ''' that is not of type BC, gives False.
+    ''' that is not of type Error, gives False.
     ''' </summary>
     Public Overrides Function ResolveError(ByVal errorToResole As Erreur, ByVal e As EventArgs) As Boolean
         'This function allow you to Resolve a specific error or thaking an action on it.
@@ -163,8 +163,8 @@ Public Class Partager_URL
         Thread.CurrentThread.CurrentUICulture = CurrentCulture
         RM = New ResourceManager("CyvoLio.WinRTPlugin.Partager_URL", GetType(Partager_URL).Assembly)
 
-        ' Errors that are not BC reach End Function and return the Boolean default, False.
-        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.BC Then
+        ' Errors of another type than Error reach End Function and return the Boolean default, False.
+        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
             If errorToResole.ErrorNumber = "BC30452" Then 'Operator '&' is not defined for type 'String' and 'Integer'. You don't put correctly your variable in the code.
                 'Delete all fantome variable
                 total_var_number = Tools.GetCurrentProjectVariableList.Count

@@ -40,7 +40,7 @@ Public Class Partager_URL_Form
             Param1 = ActionTextBox1.Text
 
             'Choose the right result for the Dialog Form
-            DialogResult = Windows.Forms.DialogResult.OK
+            DialogResult = System.Windows.Forms.DialogResult.OK
 
             'Close the form
             Me.Close()
@@ -49,7 +49,7 @@ Public Class Partager_URL_Form
 
     Private Sub FonctionForm_OnCancelButtonClicked(sender As Object, e As EventArgs) Handles Me.OnCancelButtonClicked
         ' it is not necessary to do a verification before cancelling the form.
-        DialogResult = Windows.Forms.DialogResult.Cancel
+        DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

@@ -47,7 +47,7 @@ Public Class Telecharger_Fichier
             f.Async_CheckBox_Visible = True
             f.Async_CheckBox_Checked = True
 
-            If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If f.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = f.CodeEditor_Used
                 ' The editor text is stored even when the editor is not used. Only UseCustomVBCode
                 ' decides whether GetVBCode emits it.
@@ -86,7 +86,7 @@ Public Class Telecharger_Fichier
             sw.Close()
             f.CodeEditor_Text = sw.ToString
 
-            If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If f.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 UseCustomVBCode = f.CodeEditor_Used
                 CustomVBCode = New CodeSnippetStatement(f.CodeEditor_Text)
                 IsAsync = f.Async_CheckBox_Checked
@@ -151,7 +151,7 @@ Public Class Telecharger_Fichier
         RM = New ResourceManager("CyvoLio.WinRTPlugin.Telecharger_Fichier", GetType(Telecharger_Fichier).Assembly)
 
         ' Errors of any other type fall through to the Function's default value, False.
-        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.VB Then
+        If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
             If errorToResole.ErrorNumber = "BC30452" Then
                 number_of_variable = Tools.GetCurrentProjectVariableList.Count
                 i = 0

@@ -142,7 +142,6 @@ Partial Class ActionForm
         Me.ParseCode_Button.Image = My.Resources.Resources.code
         Me.ParseCode_Button.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
         Me.ParseCode_Button.Name = "ParseCode_Button"
-        Me.ParseCode_Button.Visible = False
         resources.ApplyResources(Me.ParseCode_Button, "ParseCode_Button")
         '
         'Bottom_Panel

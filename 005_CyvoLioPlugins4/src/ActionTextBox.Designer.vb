@@ -33,6 +33,7 @@ Partial Class ActionTextBox
         Me.Insert_Button.ContextMenuStrip = Me.Insert_Menu
         Me.Insert_Button.Dock = System.Windows.Forms.DockStyle.Right
         Me.Insert_Button.Image = My.Resources.Resources.gest_var2
+        Me.Insert_Button.Text = "%"
         Me.Insert_Button.Name = "Insert_Button"
         Me.Insert_Button.Width = 24
         '

@@ -34,7 +34,9 @@ Partial Class ValueEdit
         '
         'Kinds_ToolStrip
         '
+        Me.Kinds_ToolStrip.Dock = System.Windows.Forms.DockStyle.Right
         Me.Kinds_ToolStrip.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
+        Me.Kinds_ToolStrip.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.HorizontalStackWithOverflow
         Me.Kinds_ToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Text_Button, Me.Number_Button, Me.TrueFalse_Button, Me.Color_Button, Me.Variables_Button, Me.Resources_Button, Me.VBNet_Button, Me.Other_Button, Me.Number_UpDown})
         Me.Kinds_ToolStrip.Name = "Kinds_ToolStrip"
         Me.Text_Button.Button.Image = My.Resources.Resources.Fichier_Texte
@@ -56,18 +58,18 @@ Partial Class ValueEdit
         '
         'Value_TextBox
         '
-        Me.Value_TextBox.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Value_TextBox.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Value_TextBox.Name = "Value_TextBox"
         '
         'TrueFalse_CheckBox
         '
-        Me.TrueFalse_CheckBox.Dock = System.Windows.Forms.DockStyle.Top
+        Me.TrueFalse_CheckBox.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TrueFalse_CheckBox.Name = "TrueFalse_CheckBox"
         Me.TrueFalse_CheckBox.Text = "Vrai"
         '
         'Variables_ComboBox
         '
-        Me.Variables_ComboBox.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Variables_ComboBox.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Variables_ComboBox.Name = "Variables_ComboBox"
         '
         'ValueEdit
@@ -77,7 +79,7 @@ Partial Class ValueEdit
         Me.Controls.Add(Me.Value_TextBox)
         Me.Controls.Add(Me.Kinds_ToolStrip)
         Me.Name = "ValueEdit"
-        Me.Size = New System.Drawing.Size(340, 52)
+        Me.Size = New System.Drawing.Size(340, 25)
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

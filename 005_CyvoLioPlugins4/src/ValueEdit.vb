@@ -141,6 +141,8 @@ Public Class ValueEdit
     Public Sub New()
         InitializeComponent()
         For Each button In KindButtons()
+            button.AutoSize = False
+            button.Width = 24
             AddHandler button.Button.Click, AddressOf Kind_Button_Click
         Next
         Editor = ValueType.ValueOrReference

@@ -81,21 +81,25 @@ Public Module Dialogs
         Find(Of Button)(parent, buttonName).PerformClick()
     End Sub
 
-    ''' <summary>Clicks OK and closes the message box it shows; gives its message (Mono's MessageBoxForm keeps it in msgbox_text), or Nothing.</summary>
+    ''' <summary>Runs body, closing (and collecting the texts of) the message boxes it shows: Mono's MessageBoxForm keeps its text in msgbox_text.</summary>
+    Public Function Messages(body As System.Action) As List(Of String)
+        Dim shown As New List(Of String)
+        Using timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick, Sub()
+                                       For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso Not TypeOf f Is ActionForm).ToList()
+                                           shown.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box)))
+                                           box.Close()
+                                       Next
+                                   End Sub
+            timer.Start()
+            body()
+        End Using
+        Return shown
+    End Function
+
+    ''' <summary>Clicks OK and closes the message box it shows; gives its message, or Nothing.</summary>
     Public Function RefusedOK(dialog As Form) As String
-        Dim message As String = Nothing
-        Dim timer As New Timer With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso Not TypeOf f Is ActionForm)
-                                   If box Is Nothing Then Return
-                                   timer.Stop()
-                                   box.Close()
-                                   message = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box))
-                               End Sub
-        timer.Start()
-        Click(dialog, "OK_Button")
-        timer.Dispose()
-        Return message
+        Return Messages(Sub() Click(dialog, "OK_Button")).FirstOrDefault()
     End Function
 
     ''' <summary>Raises the control's Click, as a mouse click does.</summary>

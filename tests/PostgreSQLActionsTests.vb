@@ -38,22 +38,6 @@ Public Class PostgreSQLActionsTests
         Return action
     End Function
 
-    ''' <summary>Runs body, closing (and collecting) any message box it shows.</summary>
-    Private Shared Function Messages(body As System.Action) As List(Of String)
-        Dim shown As New List(Of String)
-        Using timer As New Timer With {.Interval = 50}
-            AddHandler timer.Tick, Sub()
-                                       For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso Not TypeOf f Is ActionForm).ToList()
-                                           shown.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box)))
-                                           box.Close()
-                                       Next
-                                   End Sub
-            timer.Start()
-            body()
-        End Using
-        Return shown
-    End Function
-
     <Theory>
     <MemberData(NameOf(Jobs))>
     Public Sub EachAction_EmitsTheCallTheModuleExpects(name As String, params As String, result As String, expected As String)

@@ -20,23 +20,6 @@ Public Class WinRTPluginTests
         Return New Tools(New List(Of Variable), none, none, New List(Of Parametre), "Projet", document, handler)
     End Function
 
-    ''' <summary>Runs act, closing the message box it shows; gives the box's text (Mono keeps it in msgbox_text).</summary>
-    Private Shared Function MessageOf(act As System.Action) As String
-        Dim message As String = Nothing
-        Dim timer As New Timer With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso Not TypeOf f Is ActionForm)
-                                   If box Is Nothing Then Return
-                                   timer.Stop()
-                                   message = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box))
-                                   box.Close()
-                               End Sub
-        timer.Start()
-        act()
-        timer.Dispose()
-        Return message
-    End Function
-
     ''' <summary>W1-W13: the code each action emits (Mono writes a call with no argument without parentheses), and the ClassCode module that defines what it calls.</summary>
     <Theory>
     <InlineData("Afficher_Un_Message", "Titre|Bonjour %(VARIABLE=texte)%|Oui;Non|nombre", True, "nombre = Await CyvoLio_WinRTPlugin.ShowMessageSync(""Bonjour "" & texte, ""Titre"", ""Oui;Non"")")>
@@ -86,10 +69,10 @@ Public Class WinRTPluginTests
             For Each place In {elsewhere, At("Form1.vb", handler), At("ApplicationEvents", handler)}
                 Dim action = NewAction(name, place)
                 Dim kept = True, opened = False
-                Dim message = MessageOf(Sub() kept = Drive(Of ActionForm)(AddressOf action.Main, Sub(f)
-                                                                                                    opened = True
-                                                                                                    Click(f, "Cancel_Button")
-                                                                                                End Sub))
+                Dim message = Messages(Sub() kept = Drive(Of ActionForm)(AddressOf action.Main, Sub(f)
+                                                                                                   opened = True
+                                                                                                   Click(f, "Cancel_Button")
+                                                                                               End Sub)).FirstOrDefault()
                 Dim allowed = place IsNot elsewhere AndAlso (handler = "OnShareRequested" OrElse place.GetCurrentDocumentName() = "ApplicationEvents")
                 Assert.False(kept)
                 Assert.Equal(allowed, opened)
@@ -143,7 +126,7 @@ Public Class WinRTPluginTests
                                                                          For Each box In f.Controls.Find("Controls_Panel", True).Single().Controls.OfType(Of ActionTextBox)()
                                                                              box.Text = ""
                                                                          Next
-                                                                         message = MessageOf(Sub() Click(f, "OK_Button"))
+                                                                         message = RefusedOK(f)
                                                                          stayedOpen = f.Visible
                                                                          Click(f, "Cancel_Button")
                                                                      End Sub))

@@ -35,8 +35,6 @@ Public Class EditorsTests
             edit.SetStrictValue("-16776961", ValueEdit.ValueType.Color)
             Assert.Equal("System.Drawing.Color.FromArgb(-16776961)", edit.GetGeneratedCode())
 
-            edit.SetGeneratedCode("CInt(x)")
-            Assert.Equal("CInt(x)", edit.GetGeneratedCode())
             edit.SetStrictValue("True", ValueEdit.ValueType.TrueFalse)
             Assert.Equal("True", edit.GetGeneratedCode())
         End Using

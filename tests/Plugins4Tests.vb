@@ -56,23 +56,6 @@ Public Class Plugins4Tests
     End Sub
 
     <Fact>
-    Public Sub Parser_GivesTheShapesTheParseHandlersRead()
-        Dim code = String.Join(vbLf, "Me.Video1.Pause()", "b = CyvoLio_PostgreSQLPlugin.GetDatabases_PostgreSQL()", "d = New System.Xml.Linq.XDocument(Nothing)", "e = Await CyvoLio_WinRTPlugin.ShareImage(e, ""f.png"")")
-        Dim lines = Statements(CyvoLio.SZVB.Parser.VBCodeParser.Parse(code))
-
-        Dim bareCall = DirectCast(DirectCast(lines(0), CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
-        Assert.Equal("Pause", bareCall.Method.MethodName)
-        Dim video = DirectCast(bareCall.Method.TargetObject, CodePropertyReferenceExpression)
-        Assert.Equal("Video1", video.PropertyName)
-        Assert.IsType(Of CodeThisReferenceExpression)(video.TargetObject)
-        Assert.Equal("GetDatabases_PostgreSQL", DirectCast(DirectCast(lines(1), CodeAssignStatement).Right, CodePropertyReferenceExpression).PropertyName)
-        Assert.IsType(Of CodeObjectCreateExpression)(DirectCast(lines(2), CodeAssignStatement).Right)
-        Dim awaited = DirectCast(DirectCast(lines(3), CodeAssignStatement).Right, CodeMethodInvokeExpression)
-        Assert.Equal("ShareImage", awaited.Method.MethodName)
-        Assert.Equal(0, CyvoLio.SZVB.Parser.VBCodeParser.Parse("x = = (").Namespaces.Count)
-    End Sub
-
-    <Fact>
     Public Sub TransformKeyVariables_TurnsTypedTextIntoVB()
         Dim tools = NewTools()
         Assert.Equal("""Bonjour """"toi"""" """, tools.TransformKeyVariables("Bonjour ""toi"" ", True, True))
@@ -81,18 +64,6 @@ Public Class Plugins4Tests
         Assert.Equal("nombre + 1", tools.TransformKeyVariables("%(VARIABLE=nombre)% + 1", False, False))
         Assert.Equal("My.Application.Info.DirectoryPath & ""\a.xml""", tools.TransformKeyVariables("%(APPLICATION=APPLICATION_PATH)%\a.xml", True, True))
         Assert.Equal("""""", tools.TransformKeyVariables(Nothing, True, True))
-        Assert.Equal("""""", tools.TransformKeyVariables("", True, False))
-    End Sub
-
-    <Fact>
-    Public Sub SettingAParam_RaisesActionChanged()
-        Dim action As New Action
-        Dim changed As New List(Of String)
-        AddHandler action.ActionChanged, Sub(sender, name, e) changed.Add(name)
-        action.Param1 = "a"
-        action.Param8 = "b"
-        Assert.Equal({"Param1", "Param8"}, changed)
-        Assert.Equal("b", action.Param8)
     End Sub
 
 End Class

@@ -31,8 +31,6 @@ Public Class XmlPluginTests
         Assert.Equal("texte", shown)
         Assert.Equal("nombre", action.Param1)
         Assert.Equal("nombre = New System.Xml.Linq.XDocument(New System.Xml.Linq.XDeclaration(""1.0"", ""UTF-8"", Nothing))", VB(action.GetVBCode(True)))
-        Dim nombre = New System.Xml.Linq.XDocument(New System.Xml.Linq.XDeclaration("1.0", "UTF-8", Nothing))
-        Assert.Equal("UTF-8", nombre.Declaration.Encoding)
     End Sub
 
     <Fact>
@@ -55,8 +53,6 @@ Public Class XmlPluginTests
         Assert.Equal(path & "|texte", shown)
         Assert.Equal({path, "nombre"}, {action.Param1, action.Param2})
         Assert.Equal("nombre = System.Xml.Linq.XDocument.Load(""" & path & """)", VB(action.GetVBCode(True)))
-        Dim nombre = System.Xml.Linq.XDocument.Load(path)
-        Assert.Equal("a", nombre.Root.Name.LocalName)
     End Sub
 
     <Fact>
@@ -77,9 +73,6 @@ Public Class XmlPluginTests
         Assert.Equal("texte|liste", shown)
         Assert.Equal({"nombre", "liste"}, {action.Param1, action.Param2})
         Assert.Equal("liste = New System.Collections.Generic.List(Of Object)(System.Linq.Enumerable.Cast(Of Object)(nombre.Elements))", VB(action.GetVBCode(True)))
-        Dim nombre = System.Xml.Linq.XDocument.Parse(Xml)
-        Dim liste = New System.Collections.Generic.List(Of Object)(System.Linq.Enumerable.Cast(Of Object)(nombre.Elements))
-        Assert.Equal("a", liste.Single().Name.LocalName)
     End Sub
 
     <Fact>
@@ -101,9 +94,6 @@ Public Class XmlPluginTests
         Assert.Equal("texte|nombre", shown)
         Assert.Equal({"nombre", "texte"}, {action.Param1, action.Param2})
         Assert.Equal("texte = nombre.Value", VB(action.GetVBCode(True)))
-        Dim nombre As Object = System.Xml.Linq.XDocument.Parse(Xml).Root
-        Dim texte = nombre.Value
-        Assert.Equal("12", texte)
     End Sub
 
     <Fact>

@@ -79,15 +79,6 @@ Namespace CyvoLio.SZC.CustomComboBox
                 MyBase.OnMouseDown(e)
             End If
         End Sub
-
-        Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
-            If e.KeyCode = Keys.F4 OrElse (e.Alt AndAlso e.KeyCode = Keys.Down) Then
-                DroppedDown = True
-                e.Handled = True
-            Else
-                MyBase.OnKeyDown(e)
-            End If
-        End Sub
     End Class
 
     ''' <summary>The drop-down window: hosts one control, which it becomes the parent of.</summary>

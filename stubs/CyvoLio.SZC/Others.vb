@@ -4,12 +4,7 @@ Namespace CyvoLio.SZC.Transitions
 
     Public Class TransitionType_Flash
         Public Sub New(flashes As Integer, duration As Integer)
-            Me.Flashes = flashes
-            Me.Duration = duration
         End Sub
-
-        Public ReadOnly Property Flashes As Integer
-        Public ReadOnly Property Duration As Integer
     End Class
 
     Public Class Transition

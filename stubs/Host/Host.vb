@@ -1,16 +1,16 @@
 ' Stand-in for the visual programming tool that loads the plug-ins (not in this repository): the
 ' least of its part, not the tool's own code. It reads the current project from project.txt (beside
-' it), hands it to the actions as Tools, sets their language (Other.CurrentCulture), and does with
+' it), hands it to the actions as Tools, sets their language to French (Other.CurrentCulture), does with
 ' one action what the tool does: shows it in the toolbox, drops it into a diagram (Main), edits it
 ' (Modify), takes its code (GetVBCode) and its ClassCode module, and reports a build error to it
 ' (ResolveError).
 '
-'   CyvoLio.Host.exe [--en] [--ok] [--out <folder>] [<plug-in>.dll ...] <command>
+'   CyvoLio.Host.exe [--ok] [--out <folder>] [<plug-in>.dll ...] <command>
 '     list                                              the actions of the plug-ins: the toolbox
 '     add <ActionClass>                                 Main(), then on OK its parameters and code
 '     edit <ActionClass> [ParamN=value ...]             the same through Modify(), from saved parameters
 '     error <ActionClass> <ErrorNumber> "<message>" [ParamN=value ...]   ResolveError()
-'   --en: English (French otherwise); --ok: presses the dialog's OK once it shows; --out: where the
+'   --ok: presses the dialog's OK once it shows; --out: where the
 '   code and the ClassCode module are written (default "out"). Without .dll paths, the plug-ins
 '   001, 003 and 004 are loaded from their build output; a missing one is skipped.
 Module Program
@@ -23,7 +23,7 @@ Module Program
     <STAThread>
     Function Main(args As String()) As Integer
         Dim words = args.ToList()
-        Dim english = words.Remove("--en"), pressOK = words.Remove("--ok"), outFolder = "out"
+        Dim pressOK = words.Remove("--ok"), outFolder = "out"
         Dim i = words.IndexOf("--out")
         If i >= 0 Then outFolder = words(i + 1) : words.RemoveRange(i, 2)
         Dim dlls = words.Where(Function(w) w.EndsWith(".dll", StringComparison.OrdinalIgnoreCase)).ToList()
@@ -31,8 +31,10 @@ Module Program
         Dim root = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../..")
         If dlls.Count = 0 Then dlls = DefaultPlugins.Select(Function(p) Path.GetFullPath(Path.Combine(root, p))).ToList()
 
-        ' Every action's constructor reads the culture.
-        Plugins4.Other.CurrentCulture = New Globalization.CultureInfo(If(english, "en-US", "fr-FR"))
+        ' Every action's constructor reads the culture: the texts are French. The tool, a WinForms
+        ' program, draws its controls with visual styles (the variable picker's groups need them).
+        Plugins4.Other.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+        Application.EnableVisualStyles()
 
         Dim actions As New List(Of Type)
         For Each dll In dlls

@@ -37,6 +37,43 @@ Public Class EditorsTests
 
             edit.SetStrictValue("True", ValueEdit.ValueType.TrueFalse)
             Assert.Equal("True", edit.GetGeneratedCode())
+
+            ' Every kind that offers the "%" button turns its tokens into code.
+            For Each kind In {ValueEdit.ValueType.ValueOrReference, ValueEdit.ValueType.Resources, ValueEdit.ValueType.VBNet, ValueEdit.ValueType.Other}
+                edit.SetStrictValue("CInt(%(VARIABLE=nombre)%) * 2", kind)
+                If Find(Of Button)(edit, "Insert_Button").Visible Then Assert.Equal("CInt(nombre) * 2", edit.GetGeneratedCode())
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ValueEdit_GivesATypedNumberAndAPickedVariableBack()
+        Using host As New Form, edit As New ValueEdit With {.Tools = NewTools()}
+            host.Controls.Add(edit)
+            host.Show()
+            ' The bar: the kinds Text to Other, then the number field.
+            Dim bar = Find(Of ToolStrip)(edit, "Kinds_ToolStrip").Items.Cast(Of ToolStripControlHost).Select(Function(item) item.Control).ToList()
+            DirectCast(bar(1), Button).PerformClick()
+            Dim number = DirectCast(bar(8), NumericUpDown)
+            Dim typed = number.Controls.OfType(Of TextBox).Single()
+            Assert.True(number.ClientRectangle.Contains(typed.Bounds), "the number field hides its text: " & number.Size.ToString())
+            typed.Text = ""
+            For Each key In "42"
+                GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(typed, {New KeyPressEventArgs(key)})
+                typed.SelectedText = key
+            Next
+            Assert.Equal("42", edit.GetGeneratedCode())
+
+            DirectCast(bar(4), Button).PerformClick()
+            Dim picker = Find(Of VariablesComboBox)(edit, "Variables_ComboBox")
+            picker.DroppedDown = True
+            Dim list = picker.DropDownControl
+            Assert.True(list.Parent.ClientRectangle.Contains(list.Bounds), "the list lies outside its popup: " & list.Bounds.ToString())
+            Dim row = Find(Of ListView)(list, "ListView1").Items("texte")
+            row.Selected = True
+            RaiseClick(row.ListView)
+            Assert.Equal("texte", edit.GetStrictValue())
+            Assert.Equal("texte", edit.GetGeneratedCode())
         End Using
     End Sub
 

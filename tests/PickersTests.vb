@@ -69,6 +69,14 @@ Public Class PickersTests
             Pick(Rows(picker)(0))
             Assert.Equal("Langue", picker.GetSelectedSettingName())
             Assert.False(picker.SetSelectedSettingName("Historique"))
+
+            picker.CanSelectNoSetting = True
+            picker.SetSelectedSettingName("Langue")
+            picker.DroppedDown = True
+            Dim none = Rows(picker).Single(Function(r) r.Name = "{Nothing_SZ}")
+            Assert.Equal("(Aucun paramètre)", none.Text)
+            Pick(none)
+            Assert.Equal("", picker.GetSelectedSettingName())
         End Using
     End Sub
 

@@ -56,6 +56,29 @@ Public Class Plugins4Tests
     End Sub
 
     <Fact>
+    Public Sub CodeEditor_MakesRoomInAShortDialog_AndGivesItBack()
+        Dim action As New CyvoLio.XMLPlugin.Creer_Document_XML With {.Tools = NewTools()}
+        Dim heights As New List(Of Integer), hidden As New List(Of String)
+        Drive(Of ActionForm)(AddressOf action.Main, Sub(f)
+                                                        heights.Add(f.ClientSize.Height)
+                                                        Messages(Sub() Click(f, "ShowCode_Button"))
+                                                        Dim place = Function(name As String)
+                                                                        Dim c = Find(Of Control)(f, name)
+                                                                        Return f.RectangleToClient(c.Parent.RectangleToScreen(c.Bounds))
+                                                                    End Function
+                                                        For Each name In {"VariablesComboBox1", "CodeEditor_Used_CheckBox", "RefreshCode_Button", "CodeEditor_TextBox", "OK_Button"}
+                                                            If Not f.ClientRectangle.Contains(place(name)) Then hidden.Add(name)
+                                                        Next
+                                                        If place("VariablesComboBox1").IntersectsWith(place("Code_Panel")) Then hidden.Add("VariablesComboBox1 under the editor")
+                                                        Click(f, "ShowCode_Button")
+                                                        heights.Add(f.ClientSize.Height)
+                                                        Click(f, "Cancel_Button")
+                                                    End Sub)
+        Assert.Empty(hidden)
+        Assert.Equal(heights(0), heights(1))
+    End Sub
+
+    <Fact>
     Public Sub TransformKeyVariables_TurnsTypedTextIntoVB()
         Dim tools = NewTools()
         Assert.Equal("""Bonjour """"toi"""" """, tools.TransformKeyVariables("Bonjour ""toi"" ", True, True))

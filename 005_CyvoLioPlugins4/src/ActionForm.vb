@@ -72,13 +72,18 @@ Public Class ActionForm
         End Set
     End Property
 
-    ''' <summary>Shows or hides the code editor.</summary>
+    Private _codeEditorShown As Boolean
+
+    ''' <summary>Shows or hides the code editor: the dialog grows by its height to show it, and shrinks back.</summary>
     Public Property CodeEditor_Shown As Boolean
         Get
-            Return Code_Panel.Visible
+            Return _codeEditorShown
         End Get
         Set(value As Boolean)
+            If value = _codeEditorShown Then Return
+            _codeEditorShown = value
             Code_Panel.Visible = value
+            ClientSize = New Size(ClientSize.Width, ClientSize.Height + If(value, Code_Panel.Height, -Code_Panel.Height))
         End Set
     End Property
 

@@ -9,6 +9,8 @@ Friend Class SettingsPopup
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
+        ' The list's group 0, which the "none" entry joins (the variables popup has its own from its resources).
+        ListView1.Groups.Add("Parametres_Projet", Global.CyvoLio.Plugins3.Custom.Custom.Parametres_Projet)
 
     End Sub
 

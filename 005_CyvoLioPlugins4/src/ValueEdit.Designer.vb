@@ -71,6 +71,9 @@ Partial Class ValueEdit
         '
         Me.Variables_ComboBox.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Variables_ComboBox.Name = "Variables_ComboBox"
+        Me.Variables_ComboBox.AllowResizeDropDown = True
+        Me.Variables_ComboBox.ControlSize = New System.Drawing.Size(501, 144)
+        Me.Variables_ComboBox.DropSize = New System.Drawing.Size(121, 150)
         '
         'ValueEdit
         '

@@ -19,9 +19,9 @@ Public Class ValueEdit
         Variables
         ''' <summary>The name of a resource of the project.</summary>
         Resources
-        ''' <summary>VB code, as typed.</summary>
+        ''' <summary>VB code, as typed, key variables allowed.</summary>
         VBNet
-        ''' <summary>Any other expression, as typed.</summary>
+        ''' <summary>Any other expression, as typed, key variables allowed.</summary>
         Other
     End Enum
 
@@ -55,6 +55,8 @@ Public Class ValueEdit
                 button.Button.FlatStyle = If(Array.IndexOf(KindButtons(), button) + 1 = value, FlatStyle.Flat, FlatStyle.System)
             Next
             Value_TextBox.Visible = value = ValueType.ValueOrReference OrElse value = ValueType.Text OrElse value >= ValueType.Resources
+            ' A resource's name takes no key variable: the other text kinds turn them into code.
+            Value_TextBox.Insert_Button.Visible = value <> ValueType.Resources
             Number_UpDown.Available = value = ValueType.Number
             TrueFalse_CheckBox.Visible = value = ValueType.TrueFalse
             Color_Button.Button.BackColor = If(value = ValueType.Color, _color, SystemColors.Control)
@@ -145,6 +147,11 @@ Public Class ValueEdit
             button.Width = 24
             AddHandler button.Button.Click, AddressOf Kind_Button_Click
         Next
+        ' The field is kept at its preferred size, which Mono gives as about 20 x 4 pixels: it takes
+        ' this least width and the height of its text, from the top of its place.
+        Number_UpDown.NumericUpDown.MinimumSize = New Size(100, 0)
+        Number_UpDown.ControlAlign = ContentAlignment.TopLeft
+        AddHandler Number_UpDown.NumericUpDown.SizeChanged, Sub() Number_UpDown.NumericUpDown.Height = Number_UpDown.NumericUpDown.PreferredHeight
         Editor = ValueType.ValueOrReference
     End Sub
 
@@ -202,7 +209,7 @@ Public Class ValueEdit
         Select Case Editor
             Case ValueType.Text
                 Return Tools.TransformKeyVariables(value, True, True)
-            Case ValueType.ValueOrReference
+            Case ValueType.ValueOrReference, ValueType.VBNet, ValueType.Other
                 Return Tools.TransformKeyVariables(value, False, False)
             Case ValueType.Color
                 Return "System.Drawing.Color.FromArgb(" & value & ")"

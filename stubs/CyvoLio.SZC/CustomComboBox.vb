@@ -72,6 +72,12 @@ Namespace CyvoLio.SZC.CustomComboBox
             _popup.Show(Me, New Point(0, Height))
         End Sub
 
+        ''' <summary>The drop-down goes with the combo box: Mono's finalizer would dispose it after the display has gone.</summary>
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing Then _popup?.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             If e.Button = MouseButtons.Left Then
                 DroppedDown = Not DroppedDown
@@ -108,7 +114,8 @@ Namespace CyvoLio.SZC.CustomComboBox
                 Padding = If(Resizable, New Padding(0, 0, 0, GripSize), Padding.Empty)
                 Size = New Size(value.Width, value.Height + Padding.Vertical)
                 _host.Size = value
-                _host.Control.Size = value
+                ' At the popup's origin: the control keeps the location it had before it was hosted.
+                _host.Control.Bounds = New Rectangle(Point.Empty, value)
             End Set
         End Property
 

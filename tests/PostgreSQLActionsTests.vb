@@ -165,4 +165,40 @@ Public Class PostgreSQLActionsTests
         Assert.Equal("nombre = CyvoLio_PostgreSQLPlugin.Connect_PostgreSQL(""db.example"", ""5432"", texte, ""ventes"", ""moi"", false)", VB(action.GetVBCode(True)))
     End Sub
 
+    <Fact>
+    Public Sub GeneratedProgram_CompilesAgainstTheActionsReferences_AndConnects()
+        Dim env = Function(name As String) Environment.GetEnvironmentVariable(name)
+        Dim connect = Saved("Se_connecter_serveur_PostgreSQL", $"Param2={env("PGHOST")}~Param3={env("PGPORT")}~Param4={env("PGPASSWORD")}~Param5=postgres~Param6=False~Param7=texte~Param8={env("PGUSER")}", NewTools())
+        Dim program = String.Join(vbLf, "Module Program", "Sub Main()", "Dim texte As Object, nombre As Object", VB(connect.GetVBCode(True)),
+                                  VB(Saved("Statut_PostgreSQL", "Param1=nombre", NewTools()).GetVBCode(True)), "System.Console.Write(texte & "" "" & nombre)", "End Sub", "End Module")
+        Dim moduleCode = New IO.StreamReader(connect.GetType().Assembly.GetManifestResourceStream(connect.ClassCode)).ReadToEnd()
+
+        ' Each reference as the host resolves it: a file of 003's build output (copied beside the
+        ' program), else of the framework; an assembly name from the framework.
+        Dim output = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../003_CyvoLioPostgreSQLPlugin/src/bin/Debug/net48")
+        Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "cyvolio_" & Guid.NewGuid().ToString("N"))).FullName
+        Dim references = {GetType(Object), GetType(Uri), GetType(Enumerable), GetType(Microsoft.VisualBasic.Constants)}.Select(Function(t) t.Assembly.Location).ToList()
+        For Each reference In connect.References
+            If Not reference.EndsWith(".dll") Then
+                references.Add(Reflection.Assembly.Load(reference).Location)
+            ElseIf IO.File.Exists(IO.Path.Combine(output, reference)) Then
+                IO.File.Copy(IO.Path.Combine(output, reference), IO.Path.Combine(folder, reference))
+                references.Add(IO.Path.Combine(folder, reference))
+            Else
+                references.Add(IO.Path.Combine(Runtime.InteropServices.RuntimeEnvironment.GetRuntimeDirectory(), reference))
+            End If
+        Next
+        Dim compilation = Microsoft.CodeAnalysis.VisualBasic.VisualBasicCompilation.Create("Generated",
+            {program, moduleCode}.Select(Function(code) Microsoft.CodeAnalysis.VisualBasic.VisualBasicSyntaxTree.ParseText(code)),
+            references.Select(Function(path) Microsoft.CodeAnalysis.MetadataReference.CreateFromFile(path)),
+            New Microsoft.CodeAnalysis.VisualBasic.VisualBasicCompilationOptions(Microsoft.CodeAnalysis.OutputKind.ConsoleApplication))
+        Dim emitted = Microsoft.CodeAnalysis.FileSystemExtensions.Emit(compilation, IO.Path.Combine(folder, "Generated.exe"))
+        Assert.True(emitted.Success, String.Join(vbLf, emitted.Diagnostics))
+
+        Using run = Process.Start(New ProcessStartInfo("mono", "Generated.exe") With {.WorkingDirectory = folder, .UseShellExecute = False, .RedirectStandardOutput = True})
+            Assert.Equal("True True", run.StandardOutput.ReadToEnd())
+            run.WaitForExit()
+        End Using
+    End Sub
+
 End Class

@@ -45,6 +45,7 @@ Public Class Creer_Table_PostgreSQL
         Me.References.Add("Npgsql.dll")
         Me.References.Add("Mono.Security.dll")
         Me.References.Add("System.Data, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089")
+        Me.References.AddRange(NpgsqlReferences)
     End Sub
 
     ''' <summary>

@@ -47,6 +47,7 @@ Imports CyvoLio.SZVB
             ' Assemblies added to the generated project for the emitted call.
             .References.Add("Mono.Security.dll")
             .References.Add("System.Data, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089")
+            .References.AddRange(NpgsqlReferences)
 
         End With
     End Sub

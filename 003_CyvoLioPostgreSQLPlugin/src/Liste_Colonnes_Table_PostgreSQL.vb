@@ -38,6 +38,7 @@ Public Class Liste_Colonnes_Table_PostgreSQL
             .References.Add("Npgsql.dll")
             .References.Add("Mono.Security.dll")
             .References.Add("System.Data, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089")
+            .References.AddRange(NpgsqlReferences)
         End With
     End Sub
 

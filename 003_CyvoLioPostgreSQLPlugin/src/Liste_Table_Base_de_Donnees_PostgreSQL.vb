@@ -48,6 +48,7 @@ Public Class Liste_Table_Base_de_Donnees_PostgreSQL
         ' Handed to the host as references so the generated code and ClassCode compile.
         Me.References.Add("Mono.Security.dll")
         Me.References.Add("System.Data, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089")
+        Me.References.AddRange(NpgsqlReferences)
 
     End Sub
 

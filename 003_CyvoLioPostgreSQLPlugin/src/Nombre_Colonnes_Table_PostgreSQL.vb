@@ -41,6 +41,7 @@ Public Class Nombre_Colonnes_Table_PostgreSQL
             ' through the module named in ClassCode.
             .References.Add("Mono.Security.dll")
             .References.Add("System.Data, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089")
+            .References.AddRange(NpgsqlReferences)
 
         End With
 

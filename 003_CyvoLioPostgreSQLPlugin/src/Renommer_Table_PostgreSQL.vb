@@ -39,6 +39,7 @@ Public Class Renommer_Table_PostgreSQL
             .References.Add("Npgsql.dll")
             .References.Add("Mono.Security.dll")
             .References.Add("System.Data, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089")
+            .References.AddRange(NpgsqlReferences)
         End With
     End Sub
 

@@ -108,6 +108,12 @@ Public Class WinRTPluginTests
             If Not name.StartsWith("Partager_") Then Assert.Equal(" ", action.Param2)
             Assert.False(String.IsNullOrEmpty(arrayUsed.ErrorExplain) OrElse String.IsNullOrEmpty(arrayUsed.ErrorSolutionExplain), name)
         Next
+        For Each name In {"Ajouter_Commande_Volet", "Naviguer_Page", "Ouvrir_URL_Navigateur", "Partager_HTML", "Partager_Image", "Partager_Texte", "Partager_URL", "Telecharger_Fichier"}
+            Dim undeclared As New Erreur With {.Type = Erreur.ErrorType.Error, .ErrorNumber = "BC30451"}
+            Assert.True(NewAction(name, tools).ResolveError(undeclared, EventArgs.Empty), name)
+            Assert.DoesNotContain("«  »", undeclared.ErrorExplain)
+            Assert.False(String.IsNullOrEmpty(undeclared.ErrorExplain), name)
+        Next
         Dim stop_ = NewAction("MediaElement_Stop", tools)
         stop_.Param1 = "Me.Video9"
         Dim unknown As New Erreur With {.Type = Erreur.ErrorType.Error, .ErrorNumber = "BC30456"}
@@ -133,6 +139,33 @@ Public Class WinRTPluginTests
             Assert.False(String.IsNullOrEmpty(message), action.GetType().Name)
             Assert.True(stayedOpen)
             Assert.Null(action.Param1)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub UrlForms_ReadBackALiteralAddress_AndLeaveAComputedOneAsItIs()
+        For Each form In {({"Partager_URL", "ActionTextBox1"}), ({"Ouvrir_URL_Navigateur", "Titre_ActionTextBox"})}
+            Dim action = NewAction(form(0), At("ApplicationEvents", "OnShareRequested"))
+            action.Param1 = "https://exemple.fr/%(VARIABLE=nombre)%"
+            Dim failure As Exception = Nothing, kept As String = Nothing, literal As String = Nothing
+            Drive(Of ActionForm)(AddressOf action.Modify, Sub(f)
+                                                              Try
+                                                                  Dim field = Find(Of ActionTextBox)(f, form(1))
+                                                                  Click(f, "ShowCode_Button")
+                                                                  Click(f, "RefreshCode_Button")
+                                                                  field.Text = "autre"
+                                                                  Click(f, "ParseCode_Button")
+                                                                  kept = field.Text
+                                                                  f.CodeEditor_Text = f.CodeEditor_Text.Replace("""https://exemple.fr/"" & nombre", """https://exemple.fr/a""")
+                                                                  Click(f, "ParseCode_Button")
+                                                                  literal = field.Text
+                                                              Catch e As Exception
+                                                                  failure = e
+                                                              End Try
+                                                              Click(f, "Cancel_Button")
+                                                          End Sub)
+            Assert.Null(failure)
+            Assert.Equal({"autre", "https://exemple.fr/a"}, {kept, literal})
         Next
     End Sub
 

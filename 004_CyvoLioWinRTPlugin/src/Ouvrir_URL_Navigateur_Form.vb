@@ -101,7 +101,7 @@ Public Class Ouvrir_URL_Navigateur_Form
 
                         ' The URL is read only from a "New System.URI(...)" argument whose first
                         ' parameter is a literal value.
-                        If TypeOf instruction.Parameters(0) Is CodeDom.CodeObjectCreateExpression Then
+                        If TypeOf instruction.Parameters(0) Is CodeDom.CodeObjectCreateExpression AndAlso TypeOf CType(instruction.Parameters(0), CodeDom.CodeObjectCreateExpression).Parameters(0) Is CodeDom.CodePrimitiveExpression Then
                             Titre_ActionTextBox.Text = CType(CType(instruction.Parameters(0), CodeDom.CodeObjectCreateExpression).Parameters(0), CodeDom.CodePrimitiveExpression).Value
                         End If
 
@@ -114,7 +114,7 @@ Public Class Ouvrir_URL_Navigateur_Form
 
                     If instruction.Method.MethodName = "LaunchUriAsync" Then
 
-                        If TypeOf instruction.Parameters(0) Is CodeDom.CodeObjectCreateExpression Then
+                        If TypeOf instruction.Parameters(0) Is CodeDom.CodeObjectCreateExpression AndAlso TypeOf CType(instruction.Parameters(0), CodeDom.CodeObjectCreateExpression).Parameters(0) Is CodeDom.CodePrimitiveExpression Then
                             Titre_ActionTextBox.Text = CType(CType(instruction.Parameters(0), CodeDom.CodeObjectCreateExpression).Parameters(0), CodeDom.CodePrimitiveExpression).Value
                         End If
 

@@ -48,11 +48,12 @@ Public Class EditorsTests
 
     <Fact>
     Public Sub ValueEdit_GivesATypedNumberAndAPickedVariableBack()
-        Using host As New Form, edit As New ValueEdit With {.Tools = NewTools()}
+        Using host As New Form, edit As New ValueEdit With {.Tools = NewTools(), .ColorButtonVisible = False}
             host.Controls.Add(edit)
             host.Show()
             ' The bar: the kinds Text to Other, then the number field.
-            Dim bar = Find(Of ToolStrip)(edit, "Kinds_ToolStrip").Items.Cast(Of ToolStripControlHost).Select(Function(item) item.Control).ToList()
+            Dim strip = Find(Of ToolStrip)(edit, "Kinds_ToolStrip")
+            Dim bar = strip.Items.Cast(Of ToolStripControlHost).Select(Function(item) item.Control).ToList()
             DirectCast(bar(1), Button).PerformClick()
             Dim number = DirectCast(bar(8), NumericUpDown)
             Dim typed = number.Controls.OfType(Of TextBox).Single()
@@ -64,7 +65,11 @@ Public Class EditorsTests
             Next
             Assert.Equal("42", edit.GetGeneratedCode())
 
-            DirectCast(bar(4), Button).PerformClick()
+            ' The Colour kind is hidden: the button at the Variable item's place is the Variable button.
+            Dim place = strip.Items(4).Bounds
+            Dim onScreen = strip.GetChildAtPoint(New Point(place.X + place.Width \ 2, place.Y + place.Height \ 2), GetChildAtPointSkip.Invisible)
+            Assert.Same(bar(4), onScreen)
+            DirectCast(onScreen, Button).PerformClick()
             Dim picker = Find(Of VariablesComboBox)(edit, "Variables_ComboBox")
             picker.DroppedDown = True
             Dim list = picker.DropDownControl

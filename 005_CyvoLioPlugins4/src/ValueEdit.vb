@@ -146,6 +146,8 @@ Public Class ValueEdit
             button.AutoSize = False
             button.Width = 24
             AddHandler button.Button.Click, AddressOf Kind_Button_Click
+            ' Mono leaves a hidden item's button where it was, over the next kind's button.
+            AddHandler button.AvailableChanged, Sub() button.Button.Visible = button.Available
         Next
         ' The field is kept at its preferred size, which Mono gives as about 20 x 4 pixels: it takes
         ' this least width and the height of its text, from the top of its place.

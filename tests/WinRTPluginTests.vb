@@ -108,7 +108,7 @@ Public Class WinRTPluginTests
             If Not name.StartsWith("Partager_") Then Assert.Equal(" ", action.Param2)
             Assert.False(String.IsNullOrEmpty(arrayUsed.ErrorExplain) OrElse String.IsNullOrEmpty(arrayUsed.ErrorSolutionExplain), name)
         Next
-        For Each name In {"Ajouter_Commande_Volet", "Naviguer_Page", "Ouvrir_URL_Navigateur", "Partager_HTML", "Partager_Image", "Partager_Texte", "Partager_URL", "Telecharger_Fichier"}
+        For Each name In {"Afficher_Un_Message", "Ajouter_Commande_Volet", "Naviguer_Page", "Ouvrir_URL_Navigateur", "Partager_HTML", "Partager_Image", "Partager_Texte", "Partager_URL", "Telecharger_Fichier"}
             Dim undeclared As New Erreur With {.Type = Erreur.ErrorType.Error, .ErrorNumber = "BC30451"}
             Assert.True(NewAction(name, tools).ResolveError(undeclared, EventArgs.Empty), name)
             Assert.DoesNotContain("«  »", undeclared.ErrorExplain)

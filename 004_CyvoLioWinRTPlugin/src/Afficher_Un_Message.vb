@@ -114,8 +114,8 @@ Public Class Afficher_Un_Message
     End Function
 
     ''' <summary>
-    ''' BC30452: the array variables' tokens are removed from the title and the message. BC30451: the
-    ''' result variable is not declared.
+    ''' BC30452: the array variables' tokens are removed from the title and the message. BC30451: a name of
+    ''' the title, the message, the buttons or the result variable is not declared.
     ''' </summary>
     Public Overrides Function ResolveError(errorToResole As Projet.Erreur, e As EventArgs) As Boolean
         Threading.Thread.CurrentThread.CurrentUICulture = CyvoLio.Plugins4.Other.CurrentCulture

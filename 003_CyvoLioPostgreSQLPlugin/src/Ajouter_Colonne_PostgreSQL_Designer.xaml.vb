@@ -42,6 +42,10 @@ Public Class Ajouter_Colonne_PostgreSQL_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue, Ajouter_Colonne_PostgreSQL).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Ajouter_Colonne_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     ''' <summary>
     ''' Refreshes the list on each opening to pick up variables added since loading. The previous
     ''' text is reselected, and it clears if that variable no longer exists.

@@ -39,6 +39,10 @@ Public Class Ajouter_Ligne_Table_PostgreSQL_Designer
 
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(ModelItem.GetCurrentValue(), Ajouter_Ligne_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox1.DropDownOpened
         Dim CurrentText As String = Me.ComboBox1.Text
         Me.ComboBox1.Items.Clear()

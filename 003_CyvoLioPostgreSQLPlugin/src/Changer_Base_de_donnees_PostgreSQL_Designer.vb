@@ -33,6 +33,10 @@ Public Class Changer_Base_de_Donnees_PostgreSQL_Designer
 
         AddHandler CType(ModelItem.GetCurrentValue(), Changer_Base_de_Donnees_PostgreSQL).ActionChanged, AddressOf ActionChanged
     End Sub
+
+    Private Sub ActivityDesigner_Unloaded(sender As System.Object, e As RoutedEventArgs) Handles MyBase.Unloaded
+        RemoveHandler CType(ModelItem.GetCurrentValue(), Changer_Base_de_Donnees_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As System.EventArgs) Handles ComboBox1.DropDownOpened
         ' The list is rebuilt on every opening so that variables added since loading appear.
         ' The typed text is then selected again.

@@ -192,6 +192,10 @@ Public Class Creer_Base_de_Donnees_PostgreSQL_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue, Creer_Base_de_Donnees_PostgreSQL).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Creer_Base_de_Donnees_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     Private Sub ComboBox1_DropDownOpened(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.DropDownOpened
         ' Variables may have been added since the designer loaded, for example by ResolveError.
         ' Clear drops the selection, so the previous text is put back afterwards.

@@ -45,6 +45,10 @@ Public Class Creer_Table_PostgreSQL_Designer
         AddHandler CType(ModelItem.GetCurrentValue(), Creer_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(ModelItem.GetCurrentValue(), Creer_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     ''' <summary>
     ''' The list is rebuilt on each opening so that variables added since loading appear. The
     ''' current text is saved first because clearing the items drops the selection.

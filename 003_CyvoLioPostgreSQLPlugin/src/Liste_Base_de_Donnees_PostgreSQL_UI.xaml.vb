@@ -34,6 +34,10 @@ Partial Public Class Liste_Base_de_Donnees_PostgreSQL_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue(), Liste_Base_de_Donnees_PostgreSQL).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue(), Liste_Base_de_Donnees_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     Private Sub ComboBox1_DropDownOpened(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.DropDownOpened
         ' The current name is saved before Clear and restored afterwards, so variables added since
         ' load appear without losing the choice. A name that is no longer an array variable

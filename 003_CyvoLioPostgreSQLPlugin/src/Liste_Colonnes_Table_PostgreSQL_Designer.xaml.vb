@@ -38,6 +38,10 @@ Partial Public Class Liste_Colonnes_Table_PostgreSQL_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue(), Liste_Colonnes_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue(), Liste_Colonnes_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     Private Sub ComboBox1_DropDownOpened(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.DropDownOpened
         ' The typed or selected name is saved before Clear and restored after the rebuild, so
         ' newly added variables appear. A name no longer present matches no item and leaves

@@ -63,6 +63,10 @@ Public Class Liste_Table_Base_de_Donnees_PostgreSQL_Designer
 
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue(), Liste_Table_Base_de_Donnees_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     'When the user open the drop down list
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox1.DropDownOpened
 

@@ -59,6 +59,10 @@ Partial Public Class Modifier_Ligne_Table_PostgreSQL_Designer
 		AddHandler CType(Me.ModelItem.GetCurrentValue(), Modifier_Ligne_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
 	End Sub
 
+	Private Sub ActivityDesigner_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
+		RemoveHandler CType(Me.ModelItem.GetCurrentValue(), Modifier_Ligne_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
+	End Sub
+
 	Private Sub ComboBox1_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox1.DropDownOpened
 		' Clearing the items drops the selection, so the current name is kept and restored
 		' after the list is refilled.

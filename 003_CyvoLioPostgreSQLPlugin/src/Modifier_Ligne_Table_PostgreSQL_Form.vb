@@ -118,7 +118,7 @@ Public Class Modifier_Ligne_Table_PostgreSQL_Form
                     Dim Method = CType(CType(InstructionCode, CodeDom.CodeAssignStatement).Right, CodeDom.CodeMethodInvokeExpression)
 
                     ' Matched on the method name alone, whatever the target object.
-                    If Method.Method.MethodName = "ChangeRowTable_PostgreSQL" Then
+                    If Method.Method.MethodName = "ChangeRowTable_PostgreSQL" AndAlso Method.Parameters.Count > 2 Then
                         If TypeOf (Method.Parameters(0)) Is CodeDom.CodePrimitiveExpression Then
                             ActionTextBox1.Text = CType(Method.Parameters(0), CodeDom.CodePrimitiveExpression).Value
                         End If
@@ -139,7 +139,7 @@ Public Class Modifier_Ligne_Table_PostgreSQL_Form
                 ElseIf TypeOf (InstructionCode) Is CodeDom.CodeExpressionStatement AndAlso TypeOf CType(InstructionCode, CodeDom.CodeExpressionStatement).Expression Is CodeDom.CodeMethodInvokeExpression Then
                     Dim Method = CType(CType(InstructionCode, CodeDom.CodeExpressionStatement).Expression, CodeDom.CodeMethodInvokeExpression)
 
-                    If Method.Method.MethodName = "ChangeRowTable_PostgreSQL" Then
+                    If Method.Method.MethodName = "ChangeRowTable_PostgreSQL" AndAlso Method.Parameters.Count > 2 Then
                         If TypeOf (Method.Parameters(0)) Is CodeDom.CodePrimitiveExpression Then
                             ActionTextBox1.Text = CType(Method.Parameters(0), CodeDom.CodePrimitiveExpression).Value
                         End If

@@ -45,6 +45,10 @@ Public Class Nombre_Colonnes_Table_PostgreSQL_Designer
 
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler DirectCast(ModelItem.GetCurrentValue, Nombre_Colonnes_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     ''' <summary>
     ''' The list is rebuilt on every open so variables added since loading appear. The typed text is
     ''' restored afterwards. If that name is no longer in the list, nothing ends up selected.

@@ -44,6 +44,10 @@ Partial Public Class Nombre_Elements_Table_PostgreSQL_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue, Nombre_Elements_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Nombre_Elements_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     Private Sub ComboBox1_DropDownOpened(sender As System.Object, e As System.EventArgs) Handles ComboBox1.DropDownOpened
         ' The current text is saved before Clear drops the selection; it is then restored so the
         ' list picks up variables added since load.

@@ -36,6 +36,10 @@ Public Class Obtenir_Cellule_Table_PostgreSQL_Designer
         AddHandler CType(ModelItem.GetCurrentValue, Obtenir_Cellule_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(ModelItem.GetCurrentValue, Obtenir_Cellule_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox1.DropDownOpened
         ' Clearing the items drops the selection, so the current text is saved and reselected
         ' after the list is rebuilt from the current project variables.

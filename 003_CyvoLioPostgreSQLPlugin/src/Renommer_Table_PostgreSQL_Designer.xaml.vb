@@ -29,6 +29,10 @@ Public Class Renommer_Table_PostgreSQL_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue, Renommer_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Renommer_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     ''' <summary>A blank entry for "no variable", then the non-array variables.</summary>
     Private Sub FillVariables()
         ComboBox1.Items.Clear()

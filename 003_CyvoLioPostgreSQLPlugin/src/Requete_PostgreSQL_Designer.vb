@@ -43,6 +43,10 @@ Partial Public Class Requete_PostgreSQL_Designer
 
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue(), Requete_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As System.EventArgs) Handles ComboBox1.DropDownOpened
 
         ' Clearing Items drops the selection, so the current text is saved to reselect it once the

@@ -66,6 +66,10 @@ Public Class Se_connecter_serveur_PostgreSQL_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue, Se_connecter_serveur_PostgreSQL).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Se_connecter_serveur_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     ''' <summary>
     ''' Rebuilds the list each time it opens so variables added since loading appear. The
     ''' current text is saved before the list is cleared and reselected afterwards.

@@ -45,6 +45,10 @@ Partial Public Class Se_deconnecter_serveur_PostgreSQL_Designer
         AddHandler DirectCast(Me.ModelItem.GetCurrentValue, Se_deconnecter_serveur_PostgreSQL).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue, Se_deconnecter_serveur_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox1.DropDownOpened
         ' Clearing the items drops the selection, so the current name is kept and selected again
         ' after the list is rebuilt.

@@ -34,6 +34,10 @@ Partial Public Class Statut_PostgreSQL_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue, Statut_PostgreSQL).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Statut_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox1.DropDownOpened
         ' Items.Clear drops the selection, so the typed name is kept and reselected after the list
         ' is rebuilt from the project's current variables.

@@ -43,6 +43,10 @@ Public Class Supprimer_Ligne_Table_PostgreSQL_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue, Supprimer_Ligne_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Supprimer_Ligne_Table_PostgreSQL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox1.DropDownOpened
         ' The text is saved before Clear, which drops the selection. The list is then rebuilt so
         ' it shows variables added since load, and the choice is restored.

@@ -106,6 +106,7 @@ Public Class WinRTPluginTests
             Assert.True(action.ResolveError(arrayUsed, EventArgs.Empty), name)
             Assert.Equal("ab%(VARIABLE=texte)%", action.Param1)
             If Not name.StartsWith("Partager_") Then Assert.Equal(" ", action.Param2)
+            If name = "Naviguer_Page" OrElse name = "Ouvrir_URL_Navigateur" Then Assert.False(VB(action.GetVBCode(True)).StartsWith("="), name)
             Assert.False(String.IsNullOrEmpty(arrayUsed.ErrorExplain) OrElse String.IsNullOrEmpty(arrayUsed.ErrorSolutionExplain), name)
         Next
         For Each name In {"Afficher_Un_Message", "Ajouter_Commande_Volet", "Naviguer_Page", "Ouvrir_URL_Navigateur", "Partager_HTML", "Partager_Image", "Partager_Texte", "Partager_URL", "Telecharger_Fichier"}

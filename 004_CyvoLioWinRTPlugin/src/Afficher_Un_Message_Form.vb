@@ -136,7 +136,7 @@ Partial Public Class Afficher_Un_Message_Form
             For Each statement As CodeDom.CodeStatement In CType(sender.Namespaces(0).Types(0).Members(0), CodeDom.CodeMemberMethod).Statements
                 If TypeOf statement Is CodeDom.CodeExpressionStatement AndAlso TypeOf CType(statement, CodeDom.CodeExpressionStatement).Expression Is CodeDom.CodeMethodInvokeExpression Then
                     Dim methodeinvoke As CodeDom.CodeMethodInvokeExpression = CType(CType(statement, CodeDom.CodeExpressionStatement).Expression, CodeDom.CodeMethodInvokeExpression)
-                    If methodeinvoke.Method.MethodName = "ShowMessageSync" Then
+                    If methodeinvoke.Method.MethodName = "ShowMessageSync" AndAlso methodeinvoke.Parameters.Count > 2 Then
                         ' Only literal arguments are read back. A non-literal argument leaves the
                         ' matching field unchanged.
                         If TypeOf methodeinvoke.Parameters(0) Is CodeDom.CodePrimitiveExpression Then
@@ -162,7 +162,7 @@ Partial Public Class Afficher_Un_Message_Form
                     End If
                 ElseIf TypeOf statement Is CodeDom.CodeAssignStatement AndAlso TypeOf CType(statement, CodeDom.CodeAssignStatement).Right Is CodeDom.CodeMethodInvokeExpression Then
                     Dim methodeinvoke As CodeDom.CodeMethodInvokeExpression = CType(CType(statement, CodeDom.CodeAssignStatement).Right, CodeDom.CodeMethodInvokeExpression)
-                    If methodeinvoke.Method.MethodName = "ShowMessageSync" Then
+                    If methodeinvoke.Method.MethodName = "ShowMessageSync" AndAlso methodeinvoke.Parameters.Count > 2 Then
                         If TypeOf methodeinvoke.Parameters(0) Is CodeDom.CodePrimitiveExpression Then
                             Texte_Message_ActionTextBox.Text = CType(methodeinvoke.Parameters(0), CodeDom.CodePrimitiveExpression).Value
                         End If
@@ -297,7 +297,7 @@ Partial Public Class Afficher_Un_Message_Form
     End Sub
 
     ''' <summary>
-    ''' The new row starts as "New_Button1", and the counter rises until no item Name matches. With
+    ''' The new row starts as "New_Button1", and the counter rises until no row label matches. With
     ''' New_Button1 and New_Button2 present, the new row is New_Button3.
     ''' </summary>
     Private Sub Ajouter_Button4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ajouter_Button4.Click
@@ -308,9 +308,8 @@ Partial Public Class Afficher_Un_Message_Form
         NewListViewItem.Text = "New_Button" & compteur
         NewListViewItem.Name = NewListViewItem.Text
         While (True)
-            ' ContainsKey compares against item Name, and this method sets Name equal to the
-            ' initial text.
-            If ListView1.Items.ContainsKey(NewListViewItem.Text) Then
+            ' Labels are compared, since rows loaded from Param3 or parsed code have no Name.
+            If ListView1.Items.Cast(Of ListViewItem).Any(Function(item) item.Text = NewListViewItem.Text) Then
                 compteur += 1
                 NewListViewItem.Text = "New_Button" & compteur
                 NewListViewItem.Name = NewListViewItem.Text

@@ -30,4 +30,8 @@ Public Class Ajouter_Commande_Volet_Designer
         AddHandler DirectCast(Me.ModelItem.GetCurrentValue, Ajouter_Commande_Volet).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue, Ajouter_Commande_Volet).ActionChanged, AddressOf ActionChanged
+    End Sub
+
 End Class

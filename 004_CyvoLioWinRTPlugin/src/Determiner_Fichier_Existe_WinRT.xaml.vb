@@ -39,6 +39,10 @@ Public Class Determiner_Fichier_Existe_WinRT_Designer
         AddHandler CType(Me.ModelItem.GetCurrentValue, Determiner_Fichier_Existe_WinRT).ActionChanged, AddressOf Me.ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue, Determiner_Fichier_Existe_WinRT).ActionChanged, AddressOf Me.ActionChanged
+    End Sub
+
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox1.DropDownOpened
         ' Clearing the items can reset the text, so the current choice is captured first.
         Dim previousSelectedItem As String = Me.ComboBox1.Text

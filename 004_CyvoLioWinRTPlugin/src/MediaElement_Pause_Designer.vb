@@ -33,6 +33,10 @@ Public Class MediaElement_Pause_Designer
 
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue(), MediaElement_Pause).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     ''' <summary>
     ''' The list is rebuilt on each open to pick up controls added since load. The typed text is
     ''' saved first because Clear drops the selection.

@@ -40,6 +40,10 @@ Partial Public Class MediaElement_Play_Designer
         AddHandler DirectCast(Me.ModelItem.GetCurrentValue(), MediaElement_Play).ActionChanged, New Action.OnActionChangedEventHandler(AddressOf Me.ActionChanged)
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue(), MediaElement_Play).ActionChanged, New Action.OnActionChangedEventHandler(AddressOf Me.ActionChanged)
+    End Sub
+
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox1.DropDownOpened
         ' The current text is saved first because clearing Items drops the selection. If the
         ' control is gone after the refresh, nothing stays selected.

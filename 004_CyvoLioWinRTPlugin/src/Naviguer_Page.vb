@@ -112,8 +112,8 @@ Public Class Naviguer_Page
 				Dim Reference As New CodeDom.CodeThisReferenceExpression
 				Instruction = New CodeDom.CodeMethodInvokeExpression(Reference, "Frame.Navigate", New CodeDom.CodeExpression() {New CodeDom.CodeSnippetExpression("GetType(" & Me.Param1 & ")"), New CodeDom.CodeSnippetExpression(Me.Param4)})
 
-				' An empty Param2 means the result is discarded and the bare call is returned.
-				If Me.Param2 = "" Then
+				' An empty or blank Param2 means the result is discarded and the bare call is returned.
+				If Trim(Me.Param2) = "" Then
 					Return Instruction
 				Else
 					Return New CodeDom.CodeAssignStatement(New CodeDom.CodeVariableReferenceExpression(Me.Param2), Instruction)

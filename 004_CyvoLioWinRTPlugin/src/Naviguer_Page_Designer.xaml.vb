@@ -38,6 +38,10 @@ Public Class Naviguer_Page_Designer
 
 	End Sub
 
+	Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+		RemoveHandler CType(ModelItem.GetCurrentValue, Naviguer_Page).ActionChanged, AddressOf ActionChanged
+	End Sub
+
 	''' <summary>
 	''' The list is rebuilt on every opening, so pages added since load appear. The selection is
 	''' saved first because Items.Clear drops it.

@@ -142,9 +142,9 @@ Public Class Ouvrir_URL_Navigateur
                                                                    New CodeExpression() {New CodeSnippetExpression("New System.URI(" & Tools.TransformKeyVariables(Param1, True, True) & ")")})
 
                 'Ajout du paramètre output
-                If Param2 = "" Then  'On n'a pas besoin de récupérer un résultat, on ajoute donc pas les paramètres outputs
-                    ' Only a truly empty Param2 gives a bare call. A single space, as written by
-                    ' ResolveError, still produces an assignment.
+                If Trim(Param2) = "" Then  'On n'a pas besoin de récupérer un résultat, on ajoute donc pas les paramètres outputs
+                    ' A blank Param2, such as the single space ResolveError writes, gives a bare
+                    ' call too.
                     Return invokeInstruction
                 Else
                     'Création d'une assignation de variable

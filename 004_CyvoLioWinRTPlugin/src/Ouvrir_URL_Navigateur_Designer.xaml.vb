@@ -29,4 +29,8 @@ Public Class Ouvrir_URL_Navigateur_Designer
 
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType((Me.ModelItem.GetCurrentValue()), Ouvrir_URL_Navigateur).ActionChanged, New Plugins4.Action.OnActionChangedEventHandler(AddressOf ActionChanged)
+    End Sub
+
 End Class

@@ -25,4 +25,8 @@ Public Class Partager_HTML_Designer
         ' ignored.
         AddHandler DirectCast(Me.ModelItem.GetCurrentValue(), Partager_HTML).ActionChanged, AddressOf ActionChanged
     End Sub
+
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue(), Partager_HTML).ActionChanged, AddressOf ActionChanged
+    End Sub
 End Class

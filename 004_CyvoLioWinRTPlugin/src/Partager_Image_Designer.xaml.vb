@@ -33,4 +33,8 @@ Partial Public Class Partager_Image_Designer
         AddHandler CType(ModelItem.GetCurrentValue, Partager_Image).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(ModelItem.GetCurrentValue, Partager_Image).ActionChanged, AddressOf ActionChanged
+    End Sub
+
 End Class

@@ -26,6 +26,10 @@ Public Class Partager_Texte_Designer
         AddHandler DirectCast(Me.ModelItem.GetCurrentValue(), Partager_Texte).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue(), Partager_Texte).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     Private Sub TextBlock_MouseDown(sender As Object, e As System.Windows.RoutedEventArgs)
     End Sub
 

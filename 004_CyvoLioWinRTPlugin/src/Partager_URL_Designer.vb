@@ -32,4 +32,8 @@ Partial Public Class Partager_URL_Designer
         AddHandler DirectCast(Me.ModelItem.GetCurrentValue, Partager_URL).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler DirectCast(Me.ModelItem.GetCurrentValue, Partager_URL).ActionChanged, AddressOf ActionChanged
+    End Sub
+
 End Class

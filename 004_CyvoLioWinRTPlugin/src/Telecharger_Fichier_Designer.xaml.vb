@@ -36,5 +36,9 @@ Class Telecharger_Fichier_Designer
         AddHandler CType(ModelItem.GetCurrentValue(), Telecharger_Fichier).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles MyBase.Unloaded
+        RemoveHandler CType(ModelItem.GetCurrentValue(), Telecharger_Fichier).ActionChanged, AddressOf ActionChanged
+    End Sub
+
 
 End Class

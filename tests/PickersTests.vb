@@ -36,6 +36,8 @@ Public Class PickersTests
             Assert.False(picker.SetSelectedVariableName("liste"))
             Assert.Equal("", picker.GetSelectedVariableName())
             Assert.True(picker.SetSelectedVariableName("nombre"))
+            picker.DroppedDown = True
+            Assert.Equal({"nombre"}, Rows(picker).Where(Function(r) r.Selected).Select(Function(r) r.Name))
         End Using
     End Sub
 
@@ -77,6 +79,12 @@ Public Class PickersTests
             Assert.Equal("(Aucun paramètre)", none.Text)
             Pick(none)
             Assert.Equal("", picker.GetSelectedSettingName())
+
+            ' The popup sorts its rows: the row chosen before is the one shown selected.
+            picker.SettingsToShow = SettingsComboBox.SettingType.All
+            picker.SetSelectedSettingName("Historique")
+            picker.DroppedDown = True
+            Assert.Equal({"Historique"}, Rows(picker).Where(Function(r) r.Selected).Select(Function(r) r.Name))
         End Using
     End Sub
 

@@ -110,7 +110,7 @@ Partial Public Class SettingsComboBox
 
 
                 If s.Name = _selectedSettingName Then
-                    Ctrl_Popup.ListView1.SelectedIndices.Add(Ctrl_Popup.ListView1.Items.Count - 1)
+                    Ctrl_Popup.ListView1.SelectedIndices.Add(n.Index)
                 End If
 
             Next

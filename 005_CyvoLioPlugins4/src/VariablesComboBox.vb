@@ -108,7 +108,7 @@ Public Class VariablesComboBox
                 End With
                 Ctrl_Popup.ListView1.Items.Add(item)
                 If Var.Name = _selectedVariableName Then
-                    Ctrl_Popup.ListView1.SelectedIndices.Add(Ctrl_Popup.ListView1.Items.Count - 1)
+                    Ctrl_Popup.ListView1.SelectedIndices.Add(item.Index)
                 End If
             Next
         End If

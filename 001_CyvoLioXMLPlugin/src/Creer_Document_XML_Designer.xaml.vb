@@ -58,6 +58,10 @@ Partial Public Class Creer_Document_XML_Designer
         AddHandler buttonAction.ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(ModelItem.GetCurrentValue, Creer_Document_XML).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     ''' <summary>
     ''' This Sub occurs when the combobox drop down list are is opened
     ''' </summary>

@@ -28,6 +28,7 @@ Public Class Obtenir_Liste_Noeuds_XML_Designer
         Me.TextBlock1.Text = Variables.RM.GetString("Designer_Collaspe")
 
         Me.ComboBox1.Items.Clear()
+        Me.ComboBox0.Items.Clear()
 
         ' Array variables can only be the target list, in ComboBox1. All other variables are
         ' offered as the XML source, in ComboBox0.
@@ -46,6 +47,10 @@ Public Class Obtenir_Liste_Noeuds_XML_Designer
 
         AddHandler DirectCast(MyBase.ModelItem.GetCurrentValue, Obtenir_Liste_Noeuds_XML).ActionChanged, AddressOf ActionChanged
 
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler DirectCast(MyBase.ModelItem.GetCurrentValue, Obtenir_Liste_Noeuds_XML).ActionChanged, AddressOf ActionChanged
     End Sub
 
     ''' <summary>

@@ -31,6 +31,7 @@ Partial Public Class Obtenir_Valeur_Noeud_XML_Designer
         TextBlock1.Text = RM.GetString("Designer_Collaspe")
 
         ComboBox1.Items.Clear()
+        ComboBox0.Items.Clear()
         ' Only non-array variables are listed in both combos.
         For Each var In CType(Me.ModelItem.GetCurrentValue(), Obtenir_Valeur_Noeud_XML).Tools.GetCurrentProjectVariableList
             If Not var.Array Then
@@ -41,6 +42,10 @@ Partial Public Class Obtenir_Valeur_Noeud_XML_Designer
         ComboBox0.SelectedItem = CType(Me.ModelItem.GetCurrentValue(), Obtenir_Valeur_Noeud_XML).Param1
         ComboBox1.SelectedItem = CType(Me.ModelItem.GetCurrentValue(), Obtenir_Valeur_Noeud_XML).Param2
         AddHandler CType(Me.ModelItem.GetCurrentValue(), Obtenir_Valeur_Noeud_XML).ActionChanged, AddressOf ActionChanged
+    End Sub
+
+    Private Sub ActivityDesigner_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(Me.ModelItem.GetCurrentValue(), Obtenir_Valeur_Noeud_XML).ActionChanged, AddressOf ActionChanged
     End Sub
 
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As System.EventArgs) Handles ComboBox1.DropDownOpened

@@ -56,6 +56,10 @@ Public Class Ouvrir_Document_XML_Designer
         AddHandler CType(ModelItem.GetCurrentValue, Ouvrir_Document_XML).ActionChanged, AddressOf ActionChanged
     End Sub
 
+    Private Sub ActivityDesigner_Unloaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CType(ModelItem.GetCurrentValue, Ouvrir_Document_XML).ActionChanged, AddressOf ActionChanged
+    End Sub
+
     ''' <summary>
     ''' The list is rebuilt on every opening, so variables added since load appear. The text is
     ''' saved first because Clear drops the selection.

@@ -86,7 +86,7 @@ Public Class Requete_PostgreSQL_Form
                     If TypeOf Instr Is CodeAssignStatement Then
                         If TypeOf CType(Instr, CodeAssignStatement).Right Is CodeMethodInvokeExpression Then
                             Dim MyMeth As CodeMethodInvokeExpression = CType(CType(Instr, CodeAssignStatement).Right, CodeMethodInvokeExpression)
-                            If MyMeth.Method.MethodName = "ExecuteRequest_PostgreSQL" Then
+                            If MyMeth.Method.MethodName = "ExecuteRequest_PostgreSQL" AndAlso MyMeth.Parameters.Count > 0 Then
                                 ' The query text is taken only when the first argument is a
                                 ' literal. Any other expression leaves the box unchanged.
                                 If TypeOf MyMeth.Parameters(0) Is CodePrimitiveExpression Then
@@ -100,7 +100,7 @@ Public Class Requete_PostgreSQL_Form
                     ElseIf TypeOf Instr Is CodeExpressionStatement Then
                         If TypeOf CType(Instr, CodeExpressionStatement).Expression Is CodeMethodInvokeExpression Then
                             Dim MyMeth As CodeMethodInvokeExpression = CType(CType(Instr, CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
-                            If MyMeth.Method.MethodName = "ExecuteRequest_PostgreSQL" Then
+                            If MyMeth.Method.MethodName = "ExecuteRequest_PostgreSQL" AndAlso MyMeth.Parameters.Count > 0 Then
                                 If TypeOf MyMeth.Parameters(0) Is CodePrimitiveExpression Then
                                     ActionTextBox1.Text = CStr(CType(MyMeth.Parameters(0), CodePrimitiveExpression).Value)
                                 End If

@@ -131,7 +131,7 @@ Partial Public Class Ajouter_Ligne_Table_PostgreSQL_Form
                     ' Matched by method name only, so any qualifier in front of the call is
                     ' accepted. Only literal arguments are copied back. Other expressions leave
                     ' the text boxes unchanged.
-                    If cms.Method.MethodName = "AddRowTable_PostgreSQL" Then
+                    If cms.Method.MethodName = "AddRowTable_PostgreSQL" AndAlso cms.Parameters.Count > 1 Then
                         If TypeOf (cms.Parameters(0)) Is CodePrimitiveExpression Then ActionTextBox1.Text = CStr(CType(cms.Parameters(0), CodePrimitiveExpression).Value)
                         If TypeOf (cms.Parameters(1)) Is CodePrimitiveExpression Then ActionTextBox2.Text = CStr(CType(cms.Parameters(1), CodePrimitiveExpression).Value)
                         ' The variable is only taken when the left side is a plain variable
@@ -141,7 +141,7 @@ Partial Public Class Ajouter_Ligne_Table_PostgreSQL_Form
 
                 ElseIf TypeOf (st) Is CodeExpressionStatement AndAlso TypeOf (CType(st, CodeExpressionStatement).Expression) Is CodeMethodInvokeExpression Then
                     cms = CType(CType(st, CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
-                    If cms.Method.MethodName = "AddRowTable_PostgreSQL" Then
+                    If cms.Method.MethodName = "AddRowTable_PostgreSQL" AndAlso cms.Parameters.Count > 1 Then
                         If TypeOf (cms.Parameters(0)) Is CodePrimitiveExpression Then ActionTextBox1.Text = CStr(CType(cms.Parameters(0), CodePrimitiveExpression).Value)
                         If TypeOf (cms.Parameters(1)) Is CodePrimitiveExpression Then ActionTextBox2.Text = CStr(CType(cms.Parameters(1), CodePrimitiveExpression).Value)
                         ' A bare call has no result, so the variable selection is cleared.

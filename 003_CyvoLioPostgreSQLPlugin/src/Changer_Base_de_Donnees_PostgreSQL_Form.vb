@@ -81,7 +81,7 @@ Public Class Changer_Base_de_Donnees_PostgreSQL_Form
                     End If
                 ElseIf TypeOf (State) Is CodeDom.CodeExpressionStatement AndAlso TypeOf (CType(State, CodeDom.CodeExpressionStatement).Expression) Is CodeDom.CodeMethodInvokeExpression Then
                     Dim InvokedMethod As CodeDom.CodeMethodInvokeExpression = CType(CType(State, CodeDom.CodeExpressionStatement).Expression, CodeDom.CodeMethodInvokeExpression)
-                    If InvokedMethod.Method.MethodName = "ChangeDataBase_PostgreSQL" Then
+                    If InvokedMethod.Method.MethodName = "ChangeDataBase_PostgreSQL" AndAlso InvokedMethod.Parameters.Count > 0 Then
                         If TypeOf (InvokedMethod.Parameters.Item(0)) Is CodeDom.CodePrimitiveExpression Then ActionTextBox1.Text = DirectCast(InvokedMethod.Parameters.Item(0), CodeDom.CodePrimitiveExpression).Value
                         ' A bare call means the result is not kept, so the selection is cleared.
                         Boutons_ComboBox.SetSelectedVariableName(Nothing)

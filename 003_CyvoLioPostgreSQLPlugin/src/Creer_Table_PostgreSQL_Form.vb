@@ -98,7 +98,7 @@ Public Class Creer_Table_PostgreSQL_Form
 
                     Dim DMethodInvoke As CodeMethodInvokeExpression = CType(CType(DStatement, CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
 
-                    If DMethodInvoke.Method.MethodName = "CreateNewTable_PostgreSQL" Then
+                    If DMethodInvoke.Method.MethodName = "CreateNewTable_PostgreSQL" AndAlso DMethodInvoke.Parameters.Count > 0 Then
                         If CType(DMethodInvoke.Parameters(0), CodeExpression) IsNot Nothing AndAlso TypeOf CType(DMethodInvoke.Parameters(0), CodeExpression) Is CodePrimitiveExpression Then ActionTextBox1.Text = CType(CType(DMethodInvoke.Parameters(0), CodeExpression), CodePrimitiveExpression).Value
                         ' A bare call means no result variable, so any previous selection is
                         ' cleared.

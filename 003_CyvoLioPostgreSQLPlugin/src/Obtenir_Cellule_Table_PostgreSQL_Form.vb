@@ -91,7 +91,7 @@ Public Class Obtenir_Cellule_Table_PostgreSQL_Form
                     If TypeOf NCPOb Is CodeDom.CodeAssignStatement Then
                         If TypeOf DirectCast(NCPOb, CodeDom.CodeAssignStatement).Right Is CodeDom.CodeMethodInvokeExpression Then
                             Dim NCPOb1 As CodeDom.CodeMethodInvokeExpression = DirectCast(NCPOb, CodeDom.CodeAssignStatement).Right
-                            If NCPOb1.Method.MethodName = "GetSingleValueOfRow_PostgreSQL" Then
+                            If NCPOb1.Method.MethodName = "GetSingleValueOfRow_PostgreSQL" AndAlso NCPOb1.Parameters.Count > 2 Then
                                 ' Only literal arguments are copied, and any other expression
                                 ' leaves its field as it was.
                                 If TypeOf NCPOb1.Parameters(0) Is CodeDom.CodePrimitiveExpression Then

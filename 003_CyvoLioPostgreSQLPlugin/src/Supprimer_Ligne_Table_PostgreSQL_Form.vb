@@ -104,7 +104,7 @@ Public Class Supprimer_Ligne_Table_PostgreSQL_Form
 
                     ' Later matching statements overwrite earlier ones, so the last call found
                     ' wins.
-                    If cmie.Method.MethodName = "DeleteRowTable_PostgreSQL" Then
+                    If cmie.Method.MethodName = "DeleteRowTable_PostgreSQL" AndAlso cmie.Parameters.Count > 1 Then
 
                         ' Only literal arguments are copied back; an expression leaves the box as
                         ' it was.
@@ -124,7 +124,7 @@ Public Class Supprimer_Ligne_Table_PostgreSQL_Form
                 ElseIf TypeOf stmt Is CodeExpressionStatement AndAlso TypeOf DirectCast(stmt, CodeExpressionStatement).Expression Is CodeMethodInvokeExpression Then
                     Dim cmie As CodeMethodInvokeExpression = DirectCast(DirectCast(stmt, CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
 
-                    If cmie.Method.MethodName = "DeleteRowTable_PostgreSQL" Then
+                    If cmie.Method.MethodName = "DeleteRowTable_PostgreSQL" AndAlso cmie.Parameters.Count > 1 Then
 
                         If TypeOf cmie.Parameters(0) Is CodePrimitiveExpression Then
                             ActionTextBox1.Text = DirectCast(cmie.Parameters(0), CodePrimitiveExpression).Value

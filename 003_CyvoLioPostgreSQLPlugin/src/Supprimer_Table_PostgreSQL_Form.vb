@@ -71,7 +71,7 @@ Public Class Supprimer_Table_PostgreSQL_Form
             ElseIf TypeOf stmt Is CodeExpressionStatement AndAlso TypeOf DirectCast(stmt, CodeExpressionStatement).Expression Is CodeMethodInvokeExpression Then
                 cmie = DirectCast(DirectCast(stmt, CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
             End If
-            If cmie IsNot Nothing AndAlso cmie.Method.MethodName = "DeleteTable_PostgreSQL" Then
+            If cmie IsNot Nothing AndAlso cmie.Method.MethodName = "DeleteTable_PostgreSQL" AndAlso cmie.Parameters.Count > 0 Then
                 If TypeOf cmie.Parameters(0) Is CodePrimitiveExpression Then ActionTextBox1.Text = CStr(DirectCast(cmie.Parameters(0), CodePrimitiveExpression).Value)
                 Boutons_ComboBox.SetSelectedVariableName(variable)
             End If

@@ -97,7 +97,7 @@ Public Class Ouvrir_URL_Navigateur_Form
                 If TypeOf elem Is CodeDom.CodeExpressionStatement AndAlso TypeOf CType(elem, CodeDom.CodeExpressionStatement).Expression Is CodeDom.CodeMethodInvokeExpression Then
                     Dim instruction As CodeDom.CodeMethodInvokeExpression = CType(CType(elem, CodeDom.CodeExpressionStatement).Expression, CodeDom.CodeMethodInvokeExpression)
 
-                    If instruction.Method.MethodName = "LaunchUriAsync" Then
+                    If instruction.Method.MethodName = "LaunchUriAsync" AndAlso instruction.Parameters.Count > 0 Then
 
                         ' The URL is read only from a "New System.URI(...)" argument whose first
                         ' parameter is a literal value.

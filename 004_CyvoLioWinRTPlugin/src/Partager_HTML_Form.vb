@@ -99,7 +99,7 @@ Public Class Partager_HTML_Form
                 Dim methodeInvoke As CodeMethodInvokeExpression = DirectCast(DirectCast(statement, CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
                 ' Only a literal argument can be copied back. A call whose argument uses variables
                 ' leaves the text box unchanged, and with several calls the last literal wins.
-                If methodeInvoke.Method.MethodName = "SetHtmlFormat" AndAlso TypeOf methodeInvoke.Parameters(0) Is CodeDom.CodePrimitiveExpression Then
+                If methodeInvoke.Method.MethodName = "SetHtmlFormat" AndAlso methodeInvoke.Parameters.Count > 0 AndAlso TypeOf methodeInvoke.Parameters(0) Is CodeDom.CodePrimitiveExpression Then
                     ActionTextBox1.Text = DirectCast(methodeInvoke.Parameters(0), CodeDom.CodePrimitiveExpression).Value
                 End If
             End If

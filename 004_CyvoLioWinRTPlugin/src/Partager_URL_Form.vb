@@ -90,7 +90,7 @@ Public Class Partager_URL_Form
                 If TypeOf mysta Is CodeExpressionStatement Then
                     If TypeOf DirectCast(mysta, CodeExpressionStatement).Expression Is CodeMethodInvokeExpression Then
                         With DirectCast(DirectCast(mysta, CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
-                            If .Method.MethodName = "SetUri" AndAlso TypeOf .Parameters(0) Is CodeObjectCreateExpression AndAlso TypeOf DirectCast(.Parameters(0), CodeObjectCreateExpression).Parameters(0) Is CodePrimitiveExpression Then
+                            If .Method.MethodName = "SetUri" AndAlso .Parameters.Count > 0 AndAlso TypeOf .Parameters(0) Is CodeObjectCreateExpression AndAlso TypeOf DirectCast(.Parameters(0), CodeObjectCreateExpression).Parameters(0) Is CodePrimitiveExpression Then
                                 ' Only a literal argument is read back: a variable or an
                                 ' expression inside New Uri leaves the field as it is.
                                 ActionTextBox1.Text = CType(DirectCast(.Parameters(0), CodeObjectCreateExpression).Parameters(0), CodePrimitiveExpression).Value

@@ -52,10 +52,9 @@ Partial Public Class Creer_Document_XML_Designer
         ComboBox1.SelectedItem = CType(ModelItem.GetCurrentValue(), Creer_Document_XML).Param1
 
         'Add handle to update data
-        Dim buttonAction As Creer_Document_XML = CType(ModelItem.GetCurrentValue, Creer_Document_XML)
         ' Keeps the combobox in step when Param1 is changed elsewhere, for example from the
         ' settings dialog.
-        AddHandler buttonAction.ActionChanged, AddressOf ActionChanged
+        AddHandler CType(ModelItem.GetCurrentValue, Creer_Document_XML).ActionChanged, AddressOf ActionChanged
     End Sub
 
     Private Sub ActivityDesigner_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded

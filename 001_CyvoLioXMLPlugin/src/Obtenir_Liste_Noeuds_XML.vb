@@ -83,12 +83,12 @@ Public Class Obtenir_Liste_Noeuds_XML
             Autom_Fenetre.CodeEditor_Used = UseCustomVBCode
             Autom_Fenetre.Tools = Me.Tools
             ' When no custom code exists yet, the writer stays empty and the editor opens blank.
-            Dim OTCW As New System.IO.StringWriter
+            Dim CodeWriter As New System.IO.StringWriter
             If CustomVBCode IsNot Nothing Then
-                CodeDom.Compiler.CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement(DirectCast(CustomVBCode, CodeStatement), OTCW, New CodeDom.Compiler.CodeGeneratorOptions)
+                CodeDom.Compiler.CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement(DirectCast(CustomVBCode, CodeStatement), CodeWriter, New CodeDom.Compiler.CodeGeneratorOptions)
             End If
-            OTCW.Close()
-            Autom_Fenetre.CodeEditor_Text = OTCW.ToString
+            CodeWriter.Close()
+            Autom_Fenetre.CodeEditor_Text = CodeWriter.ToString
 
             If Autom_Fenetre.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
@@ -131,8 +131,6 @@ Public Class Obtenir_Liste_Noeuds_XML
     End Function
 
     Public Overrides Function ResolveError(ByVal errorToResole As Erreur, ByVal e As System.EventArgs) As Boolean
-        Dim nbvar As Integer = 0
-        Dim compteur As Integer = 0
 
         System.Threading.Thread.CurrentThread.CurrentUICulture = Plugins4.Other.CurrentCulture
         Variables.RM = New System.Resources.ResourceManager("CyvoLio.XMLPlugin.Obtenir_Liste_Noeuds_XML", GetType(Obtenir_Liste_Noeuds_XML).Assembly)
@@ -143,8 +141,6 @@ Public Class Obtenir_Liste_Noeuds_XML
             ' Every "%(VARIABLE=name)%" token that refers to an array variable is stripped from
             ' both parameters. Returning True marks the error as handled.
             If errorToResole.ErrorNumber = "BC30452" Then
-                nbvar = Me.Tools.GetCurrentProjectVariableList.Count
-                compteur = 0
                 For Each variable As Variable In Me.Tools.GetCurrentProjectVariableList
                     If variable.Array Then
                         ' In VB, comparing a String to Nothing is also true for "", so empty

@@ -60,15 +60,15 @@ Public Class Obtenir_Liste_Noeuds_XML_Form
             Exit Sub
         End If
 
-        Dim OCW As New System.IO.StringWriter
+        Dim CodeWriter As New System.IO.StringWriter
 
         ' This text must stay identical to GetVBCode's snippet. The parse handler below reads this
         ' same shape back.
         Dim Snippet As New System.CodeDom.CodeSnippetExpression("New System.Collections.Generic.List(Of Object)(System.Linq.Enumerable.Cast(Of Object)(" & Me.VariablesComboBox1.GetSelectedVariableName() & ".Elements))")
-        CodeDom.Compiler.CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement(New System.CodeDom.CodeAssignStatement(New CodeDom.CodeVariableReferenceExpression(Me.ComboBox1.GetSelectedVariableName), Snippet), OCW, New CodeDom.Compiler.CodeGeneratorOptions)
+        CodeDom.Compiler.CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement(New System.CodeDom.CodeAssignStatement(New CodeDom.CodeVariableReferenceExpression(Me.ComboBox1.GetSelectedVariableName), Snippet), CodeWriter, New CodeDom.Compiler.CodeGeneratorOptions)
 
-        OCW.Close()
-        Me.CodeEditor_Text = OCW.ToString()
+        CodeWriter.Close()
+        Me.CodeEditor_Text = CodeWriter.ToString()
     End Sub
 
     ''' <summary>

@@ -116,8 +116,6 @@ Public Class Obtenir_Valeur_Noeud_XML
             ' explanation and returns False.
             If errorToResole.ErrorNumber = "BC30452" Then
                 'ParamXX =  " " au lieu de null --> A cause de CodeSnippetExpression de OnRefreshCodeButtonClick
-                Dim aa As Integer = Tools.GetCurrentProjectVariableList().Count
-                Dim ii As Integer = 0
                 For Each var In Tools.GetCurrentProjectVariableList
                     If var.Array Then
                         If Param1 <> Nothing Then

@@ -142,8 +142,6 @@ Imports System.CodeDom
         '-----summary-------
         'Param2 must not be an array.
 
-        Dim NbVariable As Integer = 0
-        Dim NbActuelleVariable As Integer = 0
 
         Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         '-------------------------------Récupération du texte selon la langue-----------------------------
@@ -152,8 +150,6 @@ Imports System.CodeDom
         '-----------------------------------------------------------------------------------------------
         If errorToResole.Type = Projet.Erreur.ErrorType.Error Then
             If errorToResole.ErrorNumber = "BC30452" Then
-                NbVariable = Tools.GetCurrentProjectVariableList.Count
-                NbActuelleVariable = 0
                 '-------On recherche la variable qui pose problème en la testant-------------
                 For Each varia As Projet.Variable In Tools.GetCurrentProjectVariableList
                     ' Every array variable in the project is stripped from both parameters, not

@@ -105,8 +105,8 @@ Public Class Ajouter_Colonne_PostgreSQL
                 ' CyvoLio_PostgreSQLPlugin.AddColumnTable_PostgreSQL(<Param2>, <Param3>,
                 ' "integer"). Param2 and Param3 pass through TransformKeyVariables, while Param4
                 ' is inserted between quotes as written.
-                Dim V1 As New CodeDom.CodeVariableReferenceExpression(Param1)
-                Return New CodeDom.CodeAssignStatement(V1, New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.AddColumnTable_PostgreSQL(" & Tools.TransformKeyVariables(Param2, True, False) & ", " & Tools.TransformKeyVariables(Param3, True, False) & ", """ & Param4 & """)"))
+                Dim target As New CodeDom.CodeVariableReferenceExpression(Param1)
+                Return New CodeDom.CodeAssignStatement(target, New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.AddColumnTable_PostgreSQL(" & Tools.TransformKeyVariables(Param2, True, False) & ", " & Tools.TransformKeyVariables(Param3, True, False) & ", """ & Param4 & """)"))
             Else
                 Return New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.AddColumnTable_PostgreSQL(" & Tools.TransformKeyVariables(Param2, True, False) & ", " & Tools.TransformKeyVariables(Param3, True, False) & ", """ & Param4 & """)")
             End If
@@ -119,10 +119,6 @@ Public Class Ajouter_Colonne_PostgreSQL
     ''' non-Error type reaches End Function and returns False.
     ''' </summary>
     Public Overrides Function ResolveError(errorToResole As SZVB.Projet.Erreur, e As System.EventArgs) As Boolean
-        Dim Found_Error As Integer
-        Dim Found_Correction As Integer
-        Found_Error = 0
-        Found_Correction = 0
         Threading.Thread.CurrentThread.CurrentUICulture = Plugins4.Other.CurrentCulture
         RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Ajouter_Colonne_PostgreSQL", GetType(Ajouter_Colonne_PostgreSQL).Assembly)
         If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then

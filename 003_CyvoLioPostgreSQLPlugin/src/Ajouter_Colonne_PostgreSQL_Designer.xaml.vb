@@ -51,7 +51,7 @@ Public Class Ajouter_Colonne_PostgreSQL_Designer
     ''' text is reselected, and it clears if that variable no longer exists.
     ''' </summary>
     Private Sub ComboBox1_DropDownOpened(sender As Object, e As System.EventArgs) Handles ComboBox1.DropDownOpened
-        Dim Anc As String = CType(ComboBox1.Text, String)
+        Dim PreviousText As String = ComboBox1.Text
         ComboBox1.Items.Clear()
         ComboBox1.Items.Add("")
         For Each var In CType(Me.ModelItem.GetCurrentValue, Ajouter_Colonne_PostgreSQL).Tools.GetCurrentProjectVariableList
@@ -59,6 +59,6 @@ Public Class Ajouter_Colonne_PostgreSQL_Designer
                 ComboBox1.Items.Add(var.Name)
             End If
         Next
-        ComboBox1.SelectedItem = Anc
+        ComboBox1.SelectedItem = PreviousText
     End Sub
 End Class

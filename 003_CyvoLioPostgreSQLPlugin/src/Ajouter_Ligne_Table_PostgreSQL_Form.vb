@@ -6,7 +6,7 @@ Imports System.Collections.Generic
 
 Partial Public Class Ajouter_Ligne_Table_PostgreSQL_Form
     Private Sub FonctionForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        With CType(Me, Ajouter_Ligne_Table_PostgreSQL_Form)
+        With Me
             .CancelButtonText = RM.GetString("CancelButtonText")
             .Title = RM.GetString("DisplayName")
             .Help_File = RM.GetString("Help_File")
@@ -36,7 +36,7 @@ Partial Public Class Ajouter_Ligne_Table_PostgreSQL_Form
     Private Sub FonctionForm_OnOKButtonClicked(sender As Object, e As EventArgs) Handles MyBase.OnOKButtonClicked
 
         Dim row As DataGridViewRow
-        With CType(Me, Ajouter_Ligne_Table_PostgreSQL_Form)
+        With Me
             ' The table and connection are required. The result variable and the values are
             ' optional.
             If .ActionTextBox1.Text = "" OrElse .ActionTextBox2.Text = "" Then
@@ -81,7 +81,7 @@ Partial Public Class Ajouter_Ligne_Table_PostgreSQL_Form
 
         Dim sw As New IO.StringWriter
         Dim provider As CodeDomProvider = CodeDomProvider.CreateProvider("VB")
-        Dim t As String = Nothing
+        Dim values As String = Nothing
         Dim params As New List(Of String)
         ' Same underscore rule as on OK, so the preview matches what is stored.
         ActionTextBox1.Text = ActionTextBox1.Text.Replace(" ", "_")
@@ -95,22 +95,22 @@ Partial Public Class Ajouter_Ligne_Table_PostgreSQL_Form
             End If
         Next
 
-        ' Values are joined with ", " and the trailing ", " is trimmed. With no values, t stays
+        ' Values are joined with ", " and the trailing ", " is trimmed. With no values, it stays
         ' Nothing and the generated list literal is "{}".
         For Each s As String In params
-            t &= Tools.TransformKeyVariables(s, True, True) & ", "
+            values &= Tools.TransformKeyVariables(s, True, True) & ", "
         Next
-        If t <> Nothing Then t = t.TrimEnd(" "c).TrimEnd(","c)
+        If values <> Nothing Then values = values.TrimEnd(" "c).TrimEnd(","c)
 
         ' With a result variable, the call is generated as an assignment. Otherwise it is a bare
         ' statement.
         If Boutons_ComboBox.GetSelectedVariableName <> "" Then
-            Dim f As New CodeAssignStatement(New CodeVariableReferenceExpression(Boutons_ComboBox.GetSelectedVariableName),
-                                           New CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.AddRowTable_PostgreSQL(" & Tools.TransformKeyVariables(ActionTextBox1.Text, True, False) & ", " & Tools.TransformKeyVariables(ActionTextBox2.Text, False, False) & ", New System.Collections.Generic.List(Of Object)({" & t & "}))"))
+            Dim assignment As New CodeAssignStatement(New CodeVariableReferenceExpression(Boutons_ComboBox.GetSelectedVariableName),
+                                           New CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.AddRowTable_PostgreSQL(" & Tools.TransformKeyVariables(ActionTextBox1.Text, True, False) & ", " & Tools.TransformKeyVariables(ActionTextBox2.Text, False, False) & ", New System.Collections.Generic.List(Of Object)({" & values & "}))"))
 
-            provider.GenerateCodeFromStatement(f, sw, New CodeGeneratorOptions)
+            provider.GenerateCodeFromStatement(assignment, sw, New CodeGeneratorOptions)
         Else
-            provider.GenerateCodeFromStatement(New CodeSnippetStatement("CyvoLio_PostgreSQLPlugin.AddRowTable_PostgreSQL(" & Tools.TransformKeyVariables(ActionTextBox1.Text, True, False) & ", " & Tools.TransformKeyVariables(ActionTextBox2.Text, False, False) & ", New System.Collections.Generic.List(Of Object)({" & t & "}))"), sw, New CodeGeneratorOptions)
+            provider.GenerateCodeFromStatement(New CodeSnippetStatement("CyvoLio_PostgreSQLPlugin.AddRowTable_PostgreSQL(" & Tools.TransformKeyVariables(ActionTextBox1.Text, True, False) & ", " & Tools.TransformKeyVariables(ActionTextBox2.Text, False, False) & ", New System.Collections.Generic.List(Of Object)({" & values & "}))"), sw, New CodeGeneratorOptions)
         End If
         sw.Close()
         CodeEditor_Text = sw.ToString

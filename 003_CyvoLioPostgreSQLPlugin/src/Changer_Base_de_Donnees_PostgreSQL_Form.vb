@@ -53,8 +53,8 @@ Public Class Changer_Base_de_Donnees_PostgreSQL_Form
 
         Dim LeTextWriter As New System.IO.StringWriter
         If Not Boutons_ComboBox.GetSelectedVariableName = "" Then
-            Dim Variable As System.CodeDom.CodeStatement = New CodeDom.CodeAssignStatement(New CodeDom.CodeVariableReferenceExpression(Boutons_ComboBox.GetSelectedVariableName), New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.ChangeDataBase_PostgreSQL(" & Tools.TransformKeyVariables(ActionTextBox1.Text, True, False) & ")"))
-            CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement(Variable, LeTextWriter, New CodeGeneratorOptions())
+            Dim assignment As System.CodeDom.CodeStatement = New CodeDom.CodeAssignStatement(New CodeDom.CodeVariableReferenceExpression(Boutons_ComboBox.GetSelectedVariableName), New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.ChangeDataBase_PostgreSQL(" & Tools.TransformKeyVariables(ActionTextBox1.Text, True, False) & ")"))
+            CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement(assignment, LeTextWriter, New CodeGeneratorOptions())
         Else
             CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement(New CodeDom.CodeSnippetStatement("CyvoLio_PostgreSQLPlugin.ChangeDataBase_PostgreSQL(" & Tools.TransformKeyVariables(ActionTextBox1.Text, True, False) & ")"), LeTextWriter, New CodeGeneratorOptions())
         End If
@@ -70,17 +70,17 @@ Public Class Changer_Base_de_Donnees_PostgreSQL_Form
     ''' </summary>
     Private Sub FonctionForm_OnParseCodeButtonClick(sender As System.CodeDom.CodeCompileUnit, e As System.EventArgs) Handles MyBase.OnParseCodeButtonClick
         If Not sender Is Nothing AndAlso sender.Namespaces.Count > 0 Then
-            For Each State As System.CodeDom.CodeStatement In CType(sender.Namespaces(0).Types(0).Members(0), System.CodeDom.CodeMemberMethod).Statements
-                If TypeOf (State) Is CodeDom.CodeAssignStatement AndAlso TypeOf (CType(State, CodeDom.CodeAssignStatement).Right) Is CodeDom.CodeMethodInvokeExpression Then
-                    Dim InvokedMethod As CodeDom.CodeMethodInvokeExpression = CType(CType(State, CodeDom.CodeAssignStatement).Right, CodeDom.CodeMethodInvokeExpression)
+            For Each statement As System.CodeDom.CodeStatement In CType(sender.Namespaces(0).Types(0).Members(0), System.CodeDom.CodeMemberMethod).Statements
+                If TypeOf (statement) Is CodeDom.CodeAssignStatement AndAlso TypeOf (CType(statement, CodeDom.CodeAssignStatement).Right) Is CodeDom.CodeMethodInvokeExpression Then
+                    Dim InvokedMethod As CodeDom.CodeMethodInvokeExpression = CType(CType(statement, CodeDom.CodeAssignStatement).Right, CodeDom.CodeMethodInvokeExpression)
                     If InvokedMethod.Method.MethodName = "ChangeDataBase_PostgreSQL" Then
                         ' Only a literal argument is copied back. Any other expression leaves the
                         ' text box unchanged.
                         If TypeOf (InvokedMethod.Parameters.Item(0)) Is CodeDom.CodePrimitiveExpression Then ActionTextBox1.Text = DirectCast(InvokedMethod.Parameters.Item(0), CodeDom.CodePrimitiveExpression).Value
-                        If TypeOf (CType(State, CodeDom.CodeAssignStatement).Left) Is CodeDom.CodeVariableReferenceExpression Then Boutons_ComboBox.SetSelectedVariableName(DirectCast(CType(State, CodeDom.CodeAssignStatement).Left, CodeDom.CodeVariableReferenceExpression).VariableName)
+                        If TypeOf (CType(statement, CodeDom.CodeAssignStatement).Left) Is CodeDom.CodeVariableReferenceExpression Then Boutons_ComboBox.SetSelectedVariableName(DirectCast(CType(statement, CodeDom.CodeAssignStatement).Left, CodeDom.CodeVariableReferenceExpression).VariableName)
                     End If
-                ElseIf TypeOf (State) Is CodeDom.CodeExpressionStatement AndAlso TypeOf (CType(State, CodeDom.CodeExpressionStatement).Expression) Is CodeDom.CodeMethodInvokeExpression Then
-                    Dim InvokedMethod As CodeDom.CodeMethodInvokeExpression = CType(CType(State, CodeDom.CodeExpressionStatement).Expression, CodeDom.CodeMethodInvokeExpression)
+                ElseIf TypeOf (statement) Is CodeDom.CodeExpressionStatement AndAlso TypeOf (CType(statement, CodeDom.CodeExpressionStatement).Expression) Is CodeDom.CodeMethodInvokeExpression Then
+                    Dim InvokedMethod As CodeDom.CodeMethodInvokeExpression = CType(CType(statement, CodeDom.CodeExpressionStatement).Expression, CodeDom.CodeMethodInvokeExpression)
                     If InvokedMethod.Method.MethodName = "ChangeDataBase_PostgreSQL" AndAlso InvokedMethod.Parameters.Count > 0 Then
                         If TypeOf (InvokedMethod.Parameters.Item(0)) Is CodeDom.CodePrimitiveExpression Then ActionTextBox1.Text = DirectCast(InvokedMethod.Parameters.Item(0), CodeDom.CodePrimitiveExpression).Value
                         ' A bare call means the result is not kept, so the selection is cleared.

@@ -13,39 +13,32 @@ Public Class Creer_Base_de_Donnees_PostgreSQL_Form
     ''' their values are filled in.
     ''' </summary>
     Private Sub FonctionForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim f As Creer_Base_de_Donnees_PostgreSQL_Form = Me
-        f.CancelButtonText = RM.GetString("CancelButtonText")
-        f.Title = RM.GetString("DisplayName")
-        f.Help_File = RM.GetString("Help_File")
-        f.ActionTextBox1.Tools = f.Tools
-        f.ActionTextBox1.Text = ""
+        Me.CancelButtonText = RM.GetString("CancelButtonText")
+        Me.Title = RM.GetString("DisplayName")
+        Me.Help_File = RM.GetString("Help_File")
+        Me.ActionTextBox1.Tools = Me.Tools
+        Me.ActionTextBox1.Text = ""
 
-        f.Boutons_ComboBox.Tools = f.Tools
-        f.Boutons_ComboBox.SetSelectedVariableName(f.Param1)
+        Me.Boutons_ComboBox.Tools = Me.Tools
+        Me.Boutons_ComboBox.SetSelectedVariableName(Me.Param1)
 
         ' Param2 is used only when it is not empty; otherwise the box stays cleared.
-        If f.Param2 <> Nothing Then f.ActionTextBox1.Text = f.Param2
-
-        f = Nothing
+        If Me.Param2 <> Nothing Then Me.ActionTextBox1.Text = Me.Param2
     End Sub
     Private Sub FonctionForm_OnOKButtonClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.OnOKButtonClicked
-        Dim F As Creer_Base_de_Donnees_PostgreSQL_Form
-        F = Me
-
         ' An empty name leaves DialogResult unset, so the dialog stays open.
-        If F.ActionTextBox1.Text = "" Then
+        If Me.ActionTextBox1.Text = "" Then
             MsgBox(RM.GetString("Formulaire_Incomplet"), MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly)
             Exit Sub
         End If
         ' Spaces become underscores, so "ma base" becomes "ma_base". The text is written back so
         ' the user sees the name that will be stored.
-        F.ActionTextBox1.Text = F.ActionTextBox1.Text.Replace(" ", "_")
+        Me.ActionTextBox1.Text = Me.ActionTextBox1.Text.Replace(" ", "_")
 
-        F.Param1 = F.Boutons_ComboBox.GetSelectedVariableName
-        F.Param2 = F.ActionTextBox1.Text
-        F.DialogResult = System.Windows.Forms.DialogResult.OK
-        F.Close()
-        F = Nothing
+        Me.Param1 = Me.Boutons_ComboBox.GetSelectedVariableName
+        Me.Param2 = Me.ActionTextBox1.Text
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Close()
     End Sub
 
     Private Sub FonctionForm_OnCancelButtonClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.OnCancelButtonClicked
@@ -87,19 +80,19 @@ Public Class Creer_Base_de_Donnees_PostgreSQL_Form
                 For Each s As System.CodeDom.CodeStatement In CType(sender.Namespaces(0).Types.Item(0).Members.Item(0), System.CodeDom.CodeMemberMethod).Statements
                     If TypeOf s Is System.CodeDom.CodeAssignStatement Then
                         If TypeOf CType(s, System.CodeDom.CodeAssignStatement).Right Is System.CodeDom.CodeMethodInvokeExpression Then
-                            Dim ss As CodeMethodInvokeExpression = CType(CType(s, System.CodeDom.CodeAssignStatement).Right, System.CodeDom.CodeMethodInvokeExpression)
-                            If ss.Method.MethodName = "CreateNewDataBase_PostgreSQL" Then
+                            Dim invokedMethod As CodeMethodInvokeExpression = CType(CType(s, System.CodeDom.CodeAssignStatement).Right, System.CodeDom.CodeMethodInvokeExpression)
+                            If invokedMethod.Method.MethodName = "CreateNewDataBase_PostgreSQL" Then
                                 ' The name is copied only when it is a literal. Any other
                                 ' expression leaves the box unchanged.
-                                If TypeOf ss.Parameters.Item(0) Is System.CodeDom.CodePrimitiveExpression Then Me.ActionTextBox1.Text = CType(ss.Parameters.Item(0), System.CodeDom.CodePrimitiveExpression).Value
+                                If TypeOf invokedMethod.Parameters.Item(0) Is System.CodeDom.CodePrimitiveExpression Then Me.ActionTextBox1.Text = CType(invokedMethod.Parameters.Item(0), System.CodeDom.CodePrimitiveExpression).Value
                                 If TypeOf CType(s, System.CodeDom.CodeAssignStatement).Left Is System.CodeDom.CodeVariableReferenceExpression Then Me.Boutons_ComboBox.SetSelectedVariableName(CType(CType(s, System.CodeDom.CodeAssignStatement).Left, System.CodeDom.CodeVariableReferenceExpression).VariableName)
                             End If
                         End If
                     ElseIf TypeOf s Is System.CodeDom.CodeExpressionStatement Then
                         If TypeOf CType(s, System.CodeDom.CodeExpressionStatement).Expression Is System.CodeDom.CodeMethodInvokeExpression Then
-                            Dim ss As CodeMethodInvokeExpression = CType(CType(s, System.CodeDom.CodeExpressionStatement).Expression, System.CodeDom.CodeMethodInvokeExpression)
-                            If ss.Method.MethodName = "CreateNewDataBase_PostgreSQL" Then
-                                If TypeOf ss.Parameters.Item(0) Is System.CodeDom.CodePrimitiveExpression Then Me.ActionTextBox1.Text = CType(ss.Parameters.Item(0), System.CodeDom.CodePrimitiveExpression).Value
+                            Dim invokedMethod As CodeMethodInvokeExpression = CType(CType(s, System.CodeDom.CodeExpressionStatement).Expression, System.CodeDom.CodeMethodInvokeExpression)
+                            If invokedMethod.Method.MethodName = "CreateNewDataBase_PostgreSQL" Then
+                                If TypeOf invokedMethod.Parameters.Item(0) Is System.CodeDom.CodePrimitiveExpression Then Me.ActionTextBox1.Text = CType(invokedMethod.Parameters.Item(0), System.CodeDom.CodePrimitiveExpression).Value
                                 ' A bare call has no result variable, so the selection is cleared.
                                 Me.Boutons_ComboBox.SetSelectedVariableName(Nothing)
                             End If

@@ -128,8 +128,8 @@ Public Class Creer_Table_PostgreSQL
         End If
         ' Code is only generated when called from a function. Otherwise Nothing is returned.
         If fromFunction Then
-            Dim toReturn As String = Nothing
-            Dim toReturn2 As String = Nothing
+            Dim columnNames As String = Nothing
+            Dim columnTypes As String = Nothing
             ' In VB, comparing a string with Nothing treats "" as equal, so an empty Param3 is
             ' skipped as well.
             If Param3 <> Nothing Then
@@ -142,22 +142,22 @@ Public Class Creer_Table_PostgreSQL
                     If line.Contains("|") Then
                         ' Column names go through TransformKeyVariables as expressions, while
                         ' types are copied into quotes as typed.
-                        toReturn &= Tools.TransformKeyVariables(line.Split("|")(0), True, True) & ", "
-                        toReturn2 &= """" & line.Split("|")(1) & """, "
+                        columnNames &= Tools.TransformKeyVariables(line.Split("|")(0), True, True) & ", "
+                        columnTypes &= """" & line.Split("|")(1) & """, "
                     End If
                 Next
             End If
             ' The trailing ", " is stripped. If no entry had "|", both strings stay Nothing and
             ' each generated list is written with empty braces, "{}".
-            If toReturn <> Nothing Then toReturn = toReturn.TrimEnd(" "c).TrimEnd(","c)
-            If toReturn2 <> Nothing Then toReturn2 = toReturn2.TrimEnd(" "c).TrimEnd(","c)
+            If columnNames <> Nothing Then columnNames = columnNames.TrimEnd(" "c).TrimEnd(","c)
+            If columnTypes <> Nothing Then columnTypes = columnTypes.TrimEnd(" "c).TrimEnd(","c)
             ' When a variable is chosen in Param2, the result of CreateNewTable_PostgreSQL is
             ' assigned to it. Otherwise the call is emitted as a bare statement and its result is
             ' dropped.
             If Param2 <> Nothing Then
-                Return New CodeDom.CodeAssignStatement(New CodeDom.CodeVariableReferenceExpression(Param2), New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.CreateNewTable_PostgreSQL(" & Tools.TransformKeyVariables(Param1, True, False) & ", New System.Collections.Generic.List(Of String)({" & toReturn & "}), New System.Collections.Generic.List(Of String)({" & toReturn2 & "}))"))
+                Return New CodeDom.CodeAssignStatement(New CodeDom.CodeVariableReferenceExpression(Param2), New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.CreateNewTable_PostgreSQL(" & Tools.TransformKeyVariables(Param1, True, False) & ", New System.Collections.Generic.List(Of String)({" & columnNames & "}), New System.Collections.Generic.List(Of String)({" & columnTypes & "}))"))
             Else
-                Return New CodeDom.CodeSnippetStatement("CyvoLio_PostgreSQLPlugin.CreateNewTable_PostgreSQL(" & Tools.TransformKeyVariables(Param1, True, False) & ", New System.Collections.Generic.List(Of String)({" & toReturn & "}), New System.Collections.Generic.List(Of String)({" & toReturn2 & "}))")
+                Return New CodeDom.CodeSnippetStatement("CyvoLio_PostgreSQLPlugin.CreateNewTable_PostgreSQL(" & Tools.TransformKeyVariables(Param1, True, False) & ", New System.Collections.Generic.List(Of String)({" & columnNames & "}), New System.Collections.Generic.List(Of String)({" & columnTypes & "}))")
             End If
         Else
             Return Nothing
@@ -169,8 +169,6 @@ Public Class Creer_Table_PostgreSQL
     ''' </summary>
     ''' <remarks></remarks>
     Public Overrides Function ResolveError(errorToResole As SZVB.Projet.Erreur, e As System.EventArgs) As Boolean
-        Dim i As Integer = 0
-        Dim j As Integer = 0
         'Spécifie la culture par défaut :
         Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
 
@@ -187,15 +185,15 @@ Public Class Creer_Table_PostgreSQL
                 Return False
             ElseIf errorToResole.ErrorNumber = "BC30451" Then 'La variable 'x' n'est pas déclarée. 
                 'Vérifier qu'elle n'existe pas dans le projet
-                Dim b As Boolean
+                Dim VariableExists As Boolean
                 For Each variable In Tools.GetCurrentProjectVariableList()
                     If variable.Name = Param2 Then
-                        b = True
+                        VariableExists = True
                     End If
                 Next
                 ' Param2 is added as a project variable only when no existing variable has that
                 ' name, so repeated calls add no duplicate.
-                If Not b Then
+                If Not VariableExists Then
                     'La créer si elle n'existe pas
                     Tools.GetCurrentProjectVariableList().Add(New SZVB.Projet.Variable(Param2, False, Nothing, Nothing, False))
                 End If

@@ -70,10 +70,10 @@ Public Class Creer_Table_PostgreSQL_Form
         End If
 
         If Not Param3 = Nothing Then
-            For Each DileCheminLigne As String In Param3.Split(";")
+            For Each column As String In Param3.Split(";")
                 ' Only the first two parts of each pair are used, and pieces without "|" are
                 ' ignored.
-                If DileCheminLigne.Contains("|") Then DataGridView1.Rows.Add(DileCheminLigne.Split("|")(0), DileCheminLigne.Split("|")(1))
+                If column.Contains("|") Then DataGridView1.Rows.Add(column.Split("|")(0), column.Split("|")(1))
             Next
         End If
     End Sub
@@ -91,15 +91,15 @@ Public Class Creer_Table_PostgreSQL_Form
                     Dim DMethodInvoke As CodeMethodInvokeExpression = CType(CType(DStatement, CodeAssignStatement).Right, CodeMethodInvokeExpression)
 
                     If DMethodInvoke.Method.MethodName = "CreateNewTable_PostgreSQL" Then
-                        If CType(DMethodInvoke.Parameters(0), CodeExpression) IsNot Nothing AndAlso TypeOf CType(DMethodInvoke.Parameters(0), CodeExpression) Is CodePrimitiveExpression Then ActionTextBox1.Text = CType(CType(DMethodInvoke.Parameters(0), CodeExpression), CodePrimitiveExpression).Value
-                        If CType(CType(DStatement, CodeAssignStatement).Left, CodeExpression) IsNot Nothing AndAlso TypeOf CType(CType(DStatement, CodeAssignStatement).Left, CodeExpression) Is CodeVariableReferenceExpression Then Boutons_ComboBox.SetSelectedVariableName(CType(CType(CType(DStatement, CodeAssignStatement).Left, CodeExpression), CodeVariableReferenceExpression).VariableName)
+                        If DMethodInvoke.Parameters(0) IsNot Nothing AndAlso TypeOf DMethodInvoke.Parameters(0) Is CodePrimitiveExpression Then ActionTextBox1.Text = CType(DMethodInvoke.Parameters(0), CodePrimitiveExpression).Value
+                        If CType(DStatement, CodeAssignStatement).Left IsNot Nothing AndAlso TypeOf CType(DStatement, CodeAssignStatement).Left Is CodeVariableReferenceExpression Then Boutons_ComboBox.SetSelectedVariableName(CType(CType(DStatement, CodeAssignStatement).Left, CodeVariableReferenceExpression).VariableName)
                     End If
                 ElseIf TypeOf DStatement Is CodeExpressionStatement AndAlso TypeOf CType(DStatement, CodeExpressionStatement).Expression Is CodeMethodInvokeExpression Then
 
                     Dim DMethodInvoke As CodeMethodInvokeExpression = CType(CType(DStatement, CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
 
                     If DMethodInvoke.Method.MethodName = "CreateNewTable_PostgreSQL" AndAlso DMethodInvoke.Parameters.Count > 0 Then
-                        If CType(DMethodInvoke.Parameters(0), CodeExpression) IsNot Nothing AndAlso TypeOf CType(DMethodInvoke.Parameters(0), CodeExpression) Is CodePrimitiveExpression Then ActionTextBox1.Text = CType(CType(DMethodInvoke.Parameters(0), CodeExpression), CodePrimitiveExpression).Value
+                        If DMethodInvoke.Parameters(0) IsNot Nothing AndAlso TypeOf DMethodInvoke.Parameters(0) Is CodePrimitiveExpression Then ActionTextBox1.Text = CType(DMethodInvoke.Parameters(0), CodePrimitiveExpression).Value
                         ' A bare call means no result variable, so any previous selection is
                         ' cleared.
                         Boutons_ComboBox.SetSelectedVariableName(Nothing)

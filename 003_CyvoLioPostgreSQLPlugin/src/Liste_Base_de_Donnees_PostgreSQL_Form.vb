@@ -51,9 +51,9 @@ Partial Public Class Liste_Base_de_Donnees_PostgreSQL_Form
         Dim sw As New IO.StringWriter
         ' For a chosen variable Bases, this produces "Bases =
         ' CyvoLio_PostgreSQLPlugin.GetDatabases_PostgreSQL()". The name is placed as it stands.
-        Dim Assi As New CodeDom.CodeAssignStatement(New CodeDom.CodeVariableReferenceExpression(Boutons_ComboBox.GetSelectedVariableName), New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.GetDatabases_PostgreSQL()"))
-        Dim oCprov As CodeDom.Compiler.CodeDomProvider = CodeDom.Compiler.CodeDomProvider.CreateProvider("VB")
-        oCprov.GenerateCodeFromStatement(Assi, sw, New CodeDom.Compiler.CodeGeneratorOptions)
+        Dim assignment As New CodeDom.CodeAssignStatement(New CodeDom.CodeVariableReferenceExpression(Boutons_ComboBox.GetSelectedVariableName), New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.GetDatabases_PostgreSQL()"))
+        Dim provider As CodeDom.Compiler.CodeDomProvider = CodeDom.Compiler.CodeDomProvider.CreateProvider("VB")
+        provider.GenerateCodeFromStatement(assignment, sw, New CodeDom.Compiler.CodeGeneratorOptions)
         sw.Close()
         MyBase.CodeEditor_Text = sw.ToString
     End Sub
@@ -64,16 +64,16 @@ Partial Public Class Liste_Base_de_Donnees_PostgreSQL_Form
     ''' </summary>
     Private Sub FonctionForm_OnParseCodeButtonClick(sender As System.CodeDom.CodeCompileUnit, e As System.EventArgs) Handles MyBase.OnParseCodeButtonClick
         If Not sender Is Nothing AndAlso sender.Namespaces.Count > 0 Then
-            Dim Proprety As CodeDom.CodePropertyReferenceExpression
-            For Each Obj As CodeDom.CodeStatement In CType(sender.Namespaces(0).Types(0).Members(0), CodeDom.CodeMemberMethod).Statements
-                If TypeOf Obj Is CodeDom.CodeAssignStatement Then
-                    If TypeOf CType(Obj, CodeDom.CodeAssignStatement).Right Is CodeDom.CodePropertyReferenceExpression Then
-                        Proprety = CType(CType(Obj, CodeDom.CodeAssignStatement).Right, CodeDom.CodePropertyReferenceExpression)
+            Dim propertyReference As CodeDom.CodePropertyReferenceExpression
+            For Each statement As CodeDom.CodeStatement In CType(sender.Namespaces(0).Types(0).Members(0), CodeDom.CodeMemberMethod).Statements
+                If TypeOf statement Is CodeDom.CodeAssignStatement Then
+                    If TypeOf CType(statement, CodeDom.CodeAssignStatement).Right Is CodeDom.CodePropertyReferenceExpression Then
+                        propertyReference = CType(CType(statement, CodeDom.CodeAssignStatement).Right, CodeDom.CodePropertyReferenceExpression)
                         ' Only an assignment to a plain variable whose right side is a property
                         ' reference named GetDatabases_PostgreSQL is read back.
-                        If Proprety.PropertyName = "GetDatabases_PostgreSQL" Then
-                            If TypeOf CType(Obj, CodeDom.CodeAssignStatement).Left Is CodeDom.CodeVariableReferenceExpression Then
-                                Boutons_ComboBox.SetSelectedVariableName(CType(CType(Obj, CodeDom.CodeAssignStatement).Left, CodeDom.CodeVariableReferenceExpression).VariableName)
+                        If propertyReference.PropertyName = "GetDatabases_PostgreSQL" Then
+                            If TypeOf CType(statement, CodeDom.CodeAssignStatement).Left Is CodeDom.CodeVariableReferenceExpression Then
+                                Boutons_ComboBox.SetSelectedVariableName(CType(CType(statement, CodeDom.CodeAssignStatement).Left, CodeDom.CodeVariableReferenceExpression).VariableName)
                             End If
                         End If
                     End If

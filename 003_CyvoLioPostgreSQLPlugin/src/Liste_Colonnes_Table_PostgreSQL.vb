@@ -116,8 +116,8 @@ Public Class Liste_Colonnes_Table_PostgreSQL
     Public Overrides Function ResolveError(ByVal errorToResole As CyvoLio.SZVB.Projet.Erreur, ByVal e As System.EventArgs) As Boolean
         ' These are Visual Basic compiler error numbers: BC30311 is a value that cannot be
         ' converted, and BC30451 is a name that is not declared.
-        Const ErrorVariableUnknow As String = "BC30311"
-        Const ErrorVariableNotDefine As String = "BC30451"
+        Const ErrorCannotConvert As String = "BC30311"
+        Const ErrorNotDeclared As String = "BC30451"
 
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         Variables.RM = New ResourceManager("CyvoLio.PostgreSQLPlugin.Liste_Colonnes_Table_PostgreSQL", GetType(Liste_Colonnes_Table_PostgreSQL).Assembly)
@@ -125,21 +125,21 @@ Public Class Liste_Colonnes_Table_PostgreSQL
         If errorToResole.Type = CyvoLio.SZVB.Projet.Erreur.ErrorType.Error Then
             ' A conversion error cannot be repaired here. It gets an explanation only, and False
             ' reports it as unresolved.
-            If errorToResole.ErrorNumber = ErrorVariableUnknow Then
+            If errorToResole.ErrorNumber = ErrorCannotConvert Then
                 errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30311"), Param1)
                 errorToResole.ErrorSolutionExplain = String.Format(Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Solution_Explain_BC30311"))
                 Return False
-            ElseIf errorToResole.ErrorNumber = ErrorVariableNotDefine Then
-                Dim Contain As Boolean
+            ElseIf errorToResole.ErrorNumber = ErrorNotDeclared Then
+                Dim VariableExists As Boolean
 
-                ' Contain starts False and is set only on an exact name match with Param1.
-                For Each Obj As SZVB.Projet.Variable In Tools.GetCurrentProjectVariableList
-                    If Obj.Name = Me.Param1 Then
-                        Contain = True
+                ' VariableExists starts False and is set only on an exact name match with Param1.
+                For Each variable As SZVB.Projet.Variable In Tools.GetCurrentProjectVariableList
+                    If variable.Name = Me.Param1 Then
+                        VariableExists = True
                     End If
                 Next
 
-                If Not Contain = True Then
+                If Not VariableExists = True Then
                     ' A missing Param1 is declared as a project variable. True then reports the
                     ' error as resolved.
                     Tools.GetCurrentProjectVariableList.Add(New SZVB.Projet.Variable(Param1, False, Nothing, Nothing, False))

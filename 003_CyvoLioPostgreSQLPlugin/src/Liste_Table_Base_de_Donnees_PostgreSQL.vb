@@ -60,21 +60,21 @@ Public Class Liste_Table_Base_de_Donnees_PostgreSQL
         RM = New ResourceManager("CyvoLio.PostgreSQLPlugin.Liste_Table_Base_de_Donnees_PostgreSQL", GetType(Liste_Table_Base_de_Donnees_PostgreSQL).Assembly)
 
         'Display the create form
-        Using criu = New Liste_Table_Base_de_Donnees_PostgreSQL_Form()
+        Using form = New Liste_Table_Base_de_Donnees_PostgreSQL_Form()
 
-            criu.Tools = Me.Tools
+            form.Tools = Me.Tools
 
             'If the user clicked the OK button
-            If criu.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+            If form.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
                 'Save the parameters entered by the user
-                Me.UseCustomVBCode = criu.CodeEditor_Used
+                Me.UseCustomVBCode = form.CodeEditor_Used
                 ' The editor text is stored even when CodeEditor_Used is False, and Modify reloads
                 ' it into the editor.
-                Me.CustomVBCode = New CodeSnippetStatement(criu.CodeEditor_Text)
+                Me.CustomVBCode = New CodeSnippetStatement(form.CodeEditor_Text)
 
-                Me.Param1 = criu.Param1
-                Me.Param2 = criu.Param2
+                Me.Param1 = form.Param1
+                Me.Param2 = form.Param2
 
                 'The return value is true (everything is good)
                 Return True
@@ -95,18 +95,18 @@ Public Class Liste_Table_Base_de_Donnees_PostgreSQL
         RM = New ResourceManager("CyvoLio.PostgreSQLPlugin.Liste_Table_Base_de_Donnees_PostgreSQL", GetType(Liste_Table_Base_de_Donnees_PostgreSQL).Assembly)
 
         'Display the create form
-        Using criu = New Liste_Table_Base_de_Donnees_PostgreSQL_Form()
+        Using form = New Liste_Table_Base_de_Donnees_PostgreSQL_Form()
 
-            criu.Tools = Me.Tools
+            form.Tools = Me.Tools
 
             'Set the parameters entered by the user
-            criu.Param1 = Me.Param1
-            criu.Param2 = Me.Param2
+            form.Param1 = Me.Param1
+            form.Param2 = Me.Param2
 
             'Set the CodeEditor values
-            criu.CodeEditor_Shown = Me.UseCustomVBCode
+            form.CodeEditor_Shown = Me.UseCustomVBCode
             ' The editor starts open and active only when custom code was already in use.
-            criu.CodeEditor_Used = Me.UseCustomVBCode
+            form.CodeEditor_Used = Me.UseCustomVBCode
 
             Dim writer = New StringWriter()
 
@@ -116,17 +116,17 @@ Public Class Liste_Table_Base_de_Donnees_PostgreSQL
             End If
 
             writer.Close()
-            criu.CodeEditor_Text = writer.ToString()
+            form.CodeEditor_Text = writer.ToString()
 
             'If the user clicked the OK button
-            If criu.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+            If form.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
                 'Save the parameters entered by the user
-                Me.UseCustomVBCode = criu.CodeEditor_Used
-                Me.CustomVBCode = New CodeSnippetStatement(criu.CodeEditor_Text)
+                Me.UseCustomVBCode = form.CodeEditor_Used
+                Me.CustomVBCode = New CodeSnippetStatement(form.CodeEditor_Text)
 
-                Me.Param1 = criu.Param1
-                Me.Param2 = criu.Param2
+                Me.Param1 = form.Param1
+                Me.Param2 = form.Param2
 
                 'The return value is true (everything is good)
                 Return True
@@ -169,8 +169,6 @@ Public Class Liste_Table_Base_de_Donnees_PostgreSQL
     'This function is used when a error occure with a variable from the action. Take "Return True" if there is no error resolution process.
     Public Overrides Function ResolveError(errorToResole As CyvoLio.SZVB.Projet.Erreur, e As System.EventArgs) As Boolean
 
-        Dim nowLine As Integer = 0
-        Dim nowCol As Integer = 0
         Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New ResourceManager("CyvoLio.PostgreSQLPlugin.Liste_Table_Base_de_Donnees_PostgreSQL", GetType(Liste_Table_Base_de_Donnees_PostgreSQL).Assembly)
 

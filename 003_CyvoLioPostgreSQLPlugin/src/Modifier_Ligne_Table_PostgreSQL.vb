@@ -156,16 +156,16 @@ Public Class Modifier_Ligne_Table_PostgreSQL
 				'Erreur possible : Faute de frappe, texte à la place d'une variable, variable non déclarée
 				'----
 				' Récupération de la solution dans la liste des variables
-				Dim desaxvar As Boolean = False
+				Dim VariableExists As Boolean = False
 				' Param1 is added as a non-array variable only when no project variable
 				' already has that name, so resolving the error again does not add it twice.
 				For Each var As SZVB.Projet.Variable In Tools.GetCurrentProjectVariableList
 					If var.Name = Param1 Then
-						desaxvar = True
+						VariableExists = True
 
 					End If
 				Next
-				If desaxvar = False Then Tools.GetCurrentProjectVariableList.Add(New SZVB.Projet.Variable(Param1, False, Nothing, Nothing, False))
+				If VariableExists = False Then Tools.GetCurrentProjectVariableList.Add(New SZVB.Projet.Variable(Param1, False, Nothing, Nothing, False))
 				' Explications de l'erreur
 				errorToResole.ErrorExplain = String.Format(System.Globalization.CultureInfo.InvariantCulture, Variables.RM.GetString("Error_Explain_BC30451"), Me.Param1)
 				'----

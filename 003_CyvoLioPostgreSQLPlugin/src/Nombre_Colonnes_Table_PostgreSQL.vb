@@ -129,7 +129,7 @@ Public Class Nombre_Colonnes_Table_PostgreSQL
     Public Overrides Function ResolveError(errorToResole As SZVB.Projet.Erreur, e As EventArgs) As Boolean
 
         'Declaration de variables.
-        Dim VariableSelected As Boolean
+        Dim VariableExists As Boolean
 
         'Les ressources de langage.
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
@@ -148,11 +148,11 @@ Public Class Nombre_Colonnes_Table_PostgreSQL
                 For Each item In Tools.GetCurrentProjectVariableList
                     ' The loop does not stop at the first match. One match is enough to prevent
                     ' adding a duplicate.
-                    If item.Name = Param1 Then VariableSelected = True
+                    If item.Name = Param1 Then VariableExists = True
                 Next
 
                 'Si non on ajoute une variable au projet.
-                If VariableSelected = False Then
+                If VariableExists = False Then
                     Tools.GetCurrentProjectVariableList.Add(New SZVB.Projet.Variable(Param1, False, Nothing, Nothing, False))
                 End If
 

@@ -64,10 +64,10 @@ Public Class Nombre_Colonnes_Table_PostgreSQL_Form
         If sender Is Nothing OrElse sender.Namespaces.Count <= 0 Then Exit Sub
         ' Only the first member of the first type in the first namespace is read.
         Dim Method As CodeMemberMethod = sender.Namespaces(0).Types(0).Members(0)
-        For Each IAction As CodeStatement In Method.Statements
-            If TypeOf IAction Is CodeAssignStatement Then
-                If TypeOf CType(IAction, CodeAssignStatement).Right Is CodeMethodInvokeExpression Then
-                    Dim MyFonction As CodeMethodInvokeExpression = CType(IAction, CodeAssignStatement).Right
+        For Each statement As CodeStatement In Method.Statements
+            If TypeOf statement Is CodeAssignStatement Then
+                If TypeOf CType(statement, CodeAssignStatement).Right Is CodeMethodInvokeExpression Then
+                    Dim MyFonction As CodeMethodInvokeExpression = CType(statement, CodeAssignStatement).Right
                     ' The loop does not stop at a match, so the last matching assignment wins.
                     If MyFonction.Method.MethodName = "GetColumnsCountTable_PostgreSQL" Then
                         ' Only a literal argument restores the text box; a variable or expression
@@ -75,8 +75,8 @@ Public Class Nombre_Colonnes_Table_PostgreSQL_Form
                         If TypeOf MyFonction.Parameters(0) Is CodeDom.CodePrimitiveExpression Then
                             ActionTextBox1.Text = CType(MyFonction.Parameters(0), CodeDom.CodePrimitiveExpression).Value
                         End If
-                        If TypeOf CType(IAction, CodeAssignStatement).Left Is CodeDom.CodeVariableReferenceExpression Then
-                            Boutons_ComboBox.SetSelectedVariableName(CType(CType(IAction, CodeAssignStatement).Left, CodeDom.CodeVariableReferenceExpression).VariableName)
+                        If TypeOf CType(statement, CodeAssignStatement).Left Is CodeDom.CodeVariableReferenceExpression Then
+                            Boutons_ComboBox.SetSelectedVariableName(CType(CType(statement, CodeAssignStatement).Left, CodeDom.CodeVariableReferenceExpression).VariableName)
                         End If
                     End If
                 End If

@@ -45,17 +45,17 @@ Public Class Nombre_Elements_Table_PostgreSQL
     Public Overrides Function Main() As Boolean
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New System.Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Nombre_Elements_Table_PostgreSQL", GetType(Nombre_Elements_Table_PostgreSQL).Assembly)
-        Using NEAec_Form As New Nombre_Elements_Table_PostgreSQL_Form()
-            NEAec_Form.Tools = Tools
+        Using frm As New Nombre_Elements_Table_PostgreSQL_Form()
+            frm.Tools = Tools
             ' Values are copied back only on OK; on Cancel the action is left as it was and False
             ' is returned.
-            If NEAec_Form.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-                UseCustomVBCode = NEAec_Form.CodeEditor_Used
+            If frm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
+                UseCustomVBCode = frm.CodeEditor_Used
                 ' The editor text is always stored, even when unused; GetVBCode reads it only when
                 ' UseCustomVBCode is True.
-                CustomVBCode = New CodeSnippetStatement(NEAec_Form.CodeEditor_Text)
-                Param1 = NEAec_Form.Param1
-                Param2 = NEAec_Form.Param2
+                CustomVBCode = New CodeSnippetStatement(frm.CodeEditor_Text)
+                Param1 = frm.Param1
+                Param2 = frm.Param2
 
                 Return True
             End If
@@ -66,17 +66,17 @@ Public Class Nombre_Elements_Table_PostgreSQL
     Public Overrides Function Modify() As Boolean
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New System.Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Nombre_Elements_Table_PostgreSQL", GetType(Nombre_Elements_Table_PostgreSQL).Assembly)
-        Using NEAec_Form As New Nombre_Elements_Table_PostgreSQL_Form()
+        Using frm As New Nombre_Elements_Table_PostgreSQL_Form()
 
-            NEAec_Form.Tools = Tools
+            frm.Tools = Tools
 
             'Affectation des paramètres
-            NEAec_Form.Param1 = Param1
-            NEAec_Form.Param2 = Param2
+            frm.Param1 = Param1
+            frm.Param2 = Param2
             ' Both flags follow UseCustomVBCode, so an action with custom code reopens with the
             ' editor shown and active.
-            NEAec_Form.CodeEditor_Shown = UseCustomVBCode
-            NEAec_Form.CodeEditor_Used = UseCustomVBCode
+            frm.CodeEditor_Shown = UseCustomVBCode
+            frm.CodeEditor_Used = UseCustomVBCode
             Dim tw As New System.IO.StringWriter()
             ' With no stored statement the editor receives an empty string.
             If CustomVBCode IsNot Nothing Then
@@ -84,13 +84,13 @@ Public Class Nombre_Elements_Table_PostgreSQL
                                 CodeGeneratorOptions())
             End If
             tw.Close()
-            NEAec_Form.CodeEditor_Text = tw.ToString
+            frm.CodeEditor_Text = tw.ToString
 
-            If NEAec_Form.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-                UseCustomVBCode = NEAec_Form.CodeEditor_Used
-                CustomVBCode = New CodeSnippetStatement(NEAec_Form.CodeEditor_Text)
-                Param1 = NEAec_Form.Param1
-                Param2 = NEAec_Form.Param2
+            If frm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
+                UseCustomVBCode = frm.CodeEditor_Used
+                CustomVBCode = New CodeSnippetStatement(frm.CodeEditor_Text)
+                Param1 = frm.Param1
+                Param2 = frm.Param2
                 Return True
             End If
         End Using
@@ -116,8 +116,6 @@ Public Class Nombre_Elements_Table_PostgreSQL
     End Function
 
     Public Overrides Function ResolveError(errorToResole As Erreur, e As System.EventArgs) As Boolean
-        Dim NbErrorResolu As Integer = 0
-        Dim i As Integer = 0
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New System.Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Nombre_Elements_Table_PostgreSQL", GetType(Nombre_Elements_Table_PostgreSQL).Assembly)
         ' Errors that are not VB code errors reach End Function and return the default False.

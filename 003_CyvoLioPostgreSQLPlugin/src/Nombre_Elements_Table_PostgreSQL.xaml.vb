@@ -51,13 +51,13 @@ Partial Public Class Nombre_Elements_Table_PostgreSQL_Designer
     Private Sub ComboBox1_DropDownOpened(sender As System.Object, e As System.EventArgs) Handles ComboBox1.DropDownOpened
         ' The current text is saved before Clear drops the selection; it is then restored so the
         ' list picks up variables added since load.
-        Dim value1$ = ComboBox1.Text
+        Dim PreviousText As String = ComboBox1.Text
         ComboBox1.Items.Clear()
         For Each var In CType(Me.ModelItem.GetCurrentValue, Nombre_Elements_Table_PostgreSQL).Tools.GetCurrentProjectVariableList
             If var.Array = False Then
                 ComboBox1.Items.Add(var.Name)
             End If
         Next
-        ComboBox1.SelectedItem = value1
+        ComboBox1.SelectedItem = PreviousText
     End Sub
 End Class

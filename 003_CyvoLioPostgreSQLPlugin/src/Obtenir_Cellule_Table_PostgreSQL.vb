@@ -104,12 +104,12 @@ Public Class Obtenir_Cellule_Table_PostgreSQL
             ' The call is generated only inside a function; elsewhere nothing is emitted, in line
             ' with CompatibleClass being False.
             If fromFunction Then
-                Dim writer As New CodeDom.CodeVariableReferenceExpression(Param1)
+                Dim target As New CodeDom.CodeVariableReferenceExpression(Param1)
                 ' The arguments go in the order Param2, Param4, Param3, and only Param3 is
                 ' transformed with False as its first flag. With Param1 "x" this yields x =
                 ' CyvoLio_PostgreSQLPlugin.GetSingleValueOfRow_PostgreSQL(Param2, Param4, Param3),
                 ' each parameter in its transformed form.
-                Return New CodeDom.CodeAssignStatement(writer, New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.GetSingleValueOfRow_PostgreSQL(" + Tools.TransformKeyVariables(Param2, True, False) + ", " + Tools.TransformKeyVariables(Param4, True, False) + ", " + Tools.TransformKeyVariables(Param3, False, False) + ")"))
+                Return New CodeDom.CodeAssignStatement(target, New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.GetSingleValueOfRow_PostgreSQL(" + Tools.TransformKeyVariables(Param2, True, False) + ", " + Tools.TransformKeyVariables(Param4, True, False) + ", " + Tools.TransformKeyVariables(Param3, False, False) + ")"))
             Else
                 Return Nothing
             End If
@@ -117,8 +117,6 @@ Public Class Obtenir_Cellule_Table_PostgreSQL
     End Function
 
     Public Overrides Function ResolveError(errorToResole As Erreur, e As EventArgs) As Boolean
-        Dim errorline As Integer = 0
-        Dim errorcolumn As Integer = 0
         Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         Variables.RM = New ResourceManager("CyvoLio.PostgreSQLPlugin.Obtenir_Cellule_Table_PostgreSQL", GetType(Obtenir_Cellule_Table_PostgreSQL).Assembly)
         If errorToResole.Type = Erreur.ErrorType.Error Then

@@ -86,27 +86,27 @@ Public Class Obtenir_Cellule_Table_PostgreSQL_Form
         If Not sender Is Nothing Then
             If sender.Namespaces.Count > 0 Then
 
-                For Each NCPOb As CodeDom.CodeStatement In DirectCast(sender.Namespaces(0).Types(0).Members(0), CodeDom.CodeMemberMethod).Statements
+                For Each statement As CodeDom.CodeStatement In DirectCast(sender.Namespaces(0).Types(0).Members(0), CodeDom.CodeMemberMethod).Statements
 
-                    If TypeOf NCPOb Is CodeDom.CodeAssignStatement Then
-                        If TypeOf DirectCast(NCPOb, CodeDom.CodeAssignStatement).Right Is CodeDom.CodeMethodInvokeExpression Then
-                            Dim NCPOb1 As CodeDom.CodeMethodInvokeExpression = DirectCast(NCPOb, CodeDom.CodeAssignStatement).Right
-                            If NCPOb1.Method.MethodName = "GetSingleValueOfRow_PostgreSQL" AndAlso NCPOb1.Parameters.Count > 2 Then
+                    If TypeOf statement Is CodeDom.CodeAssignStatement Then
+                        If TypeOf DirectCast(statement, CodeDom.CodeAssignStatement).Right Is CodeDom.CodeMethodInvokeExpression Then
+                            Dim invoke As CodeDom.CodeMethodInvokeExpression = DirectCast(statement, CodeDom.CodeAssignStatement).Right
+                            If invoke.Method.MethodName = "GetSingleValueOfRow_PostgreSQL" AndAlso invoke.Parameters.Count > 2 Then
                                 ' Only literal arguments are copied, and any other expression
                                 ' leaves its field as it was.
-                                If TypeOf NCPOb1.Parameters(0) Is CodeDom.CodePrimitiveExpression Then
-                                    ActionTextBox1.Text = CType(NCPOb1.Parameters(0), CodeDom.CodePrimitiveExpression).Value
+                                If TypeOf invoke.Parameters(0) Is CodeDom.CodePrimitiveExpression Then
+                                    ActionTextBox1.Text = CType(invoke.Parameters(0), CodeDom.CodePrimitiveExpression).Value
                                 End If
-                                If TypeOf NCPOb1.Parameters(1) Is CodeDom.CodePrimitiveExpression Then
-                                    ActionTextBox3.Text = CType(NCPOb1.Parameters(1), CodeDom.CodePrimitiveExpression).Value
+                                If TypeOf invoke.Parameters(1) Is CodeDom.CodePrimitiveExpression Then
+                                    ActionTextBox3.Text = CType(invoke.Parameters(1), CodeDom.CodePrimitiveExpression).Value
                                 End If
-                                If TypeOf NCPOb1.Parameters(2) Is CodeDom.CodePrimitiveExpression Then
-                                    ActionTextBox2.Text = CType(NCPOb1.Parameters(2), CodeDom.CodePrimitiveExpression).Value
+                                If TypeOf invoke.Parameters(2) Is CodeDom.CodePrimitiveExpression Then
+                                    ActionTextBox2.Text = CType(invoke.Parameters(2), CodeDom.CodePrimitiveExpression).Value
                                 End If
                                 ' The variable is selected only when the left side is a plain
                                 ' variable reference.
-                                If TypeOf DirectCast(NCPOb, CodeDom.CodeAssignStatement).Left Is CodeDom.CodeVariableReferenceExpression Then
-                                    Boutons_ComboBox.SetSelectedVariableName(CType(DirectCast(NCPOb, CodeDom.CodeAssignStatement).Left, CodeDom.CodeVariableReferenceExpression).VariableName)
+                                If TypeOf DirectCast(statement, CodeDom.CodeAssignStatement).Left Is CodeDom.CodeVariableReferenceExpression Then
+                                    Boutons_ComboBox.SetSelectedVariableName(CType(DirectCast(statement, CodeDom.CodeAssignStatement).Left, CodeDom.CodeVariableReferenceExpression).VariableName)
                                 End If
                             End If
                         End If

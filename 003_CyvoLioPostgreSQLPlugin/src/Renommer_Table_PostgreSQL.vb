@@ -54,19 +54,19 @@ Public Class Renommer_Table_PostgreSQL
         Variables.RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Renommer_Table_PostgreSQL", Reflection.Assembly.GetExecutingAssembly())
 
 
-        Using Ob As New Renommer_Table_PostgreSQL_Form
-            Ob.Tools = Me.Tools
+        Using frm As New Renommer_Table_PostgreSQL_Form
+            frm.Tools = Me.Tools
 
-            Dim result As DialogResult = Ob.ShowDialog()
+            Dim result As DialogResult = frm.ShowDialog()
 
             If (result = DialogResult.OK) Then
-                UseCustomVBCode = Ob.CodeEditor_Used
+                UseCustomVBCode = frm.CodeEditor_Used
                 ' The editor text is stored even when CodeEditor_Used is False, and GetVBCode then
                 ' ignores it.
-                CustomVBCode = New CodeDom.CodeSnippetStatement(Ob.CodeEditor_Text)
-                Param1 = Ob.Param1
-                Param2 = Ob.Param2
-                Param3 = Ob.Param3
+                CustomVBCode = New CodeDom.CodeSnippetStatement(frm.CodeEditor_Text)
+                Param1 = frm.Param1
+                Param2 = frm.Param2
+                Param3 = frm.Param3
                 Return True
             Else
                 Return False
@@ -80,13 +80,13 @@ Public Class Renommer_Table_PostgreSQL
         Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         Variables.RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Renommer_Table_PostgreSQL", Reflection.Assembly.GetExecutingAssembly())
 
-        Using Ob As New Renommer_Table_PostgreSQL_Form
-            Ob.Tools = Me.Tools
-            Ob.Param1 = Param1
-            Ob.Param2 = Param2
-            Ob.Param3 = Param3
-            Ob.CodeEditor_Shown = UseCustomVBCode()
-            Ob.CodeEditor_Used = UseCustomVBCode()
+        Using frm As New Renommer_Table_PostgreSQL_Form
+            frm.Tools = Me.Tools
+            frm.Param1 = Param1
+            frm.Param2 = Param2
+            frm.Param3 = Param3
+            frm.CodeEditor_Shown = UseCustomVBCode()
+            frm.CodeEditor_Used = UseCustomVBCode()
             ' An existing custom statement is turned back into VB text for the editor. With none,
             ' the editor gets an empty string.
             Dim sw As New System.IO.StringWriter
@@ -95,16 +95,16 @@ Public Class Renommer_Table_PostgreSQL
                 prov.GenerateCodeFromStatement(CustomVBCode, sw, New CodeDom.Compiler.CodeGeneratorOptions)
             End If
             sw.Close()
-            Ob.CodeEditor_Text = sw.ToString
+            frm.CodeEditor_Text = sw.ToString
 
-            Dim result As DialogResult = Ob.ShowDialog()
+            Dim result As DialogResult = frm.ShowDialog()
 
             If (result = DialogResult.OK) Then
-                UseCustomVBCode = Ob.CodeEditor_Used
-                CustomVBCode = New CodeDom.CodeSnippetStatement(Ob.CodeEditor_Text)
-                Param1 = Ob.Param1
-                Param2 = Ob.Param2
-                Param3 = Ob.Param3
+                UseCustomVBCode = frm.CodeEditor_Used
+                CustomVBCode = New CodeDom.CodeSnippetStatement(frm.CodeEditor_Text)
+                Param1 = frm.Param1
+                Param2 = frm.Param2
+                Param3 = frm.Param3
                 Return True
             Else
                 Return False
@@ -124,10 +124,10 @@ Public Class Renommer_Table_PostgreSQL
                 ' A String equals Nothing when it is empty, so an empty Param1 also yields the
                 ' bare call with no assignment.
                 If Param1 <> Nothing Then
-                    Dim CodeAssignOb As New CodeDom.CodeVariableReferenceExpression(Param1)
+                    Dim target As New CodeDom.CodeVariableReferenceExpression(Param1)
                     ' For Param1 "ok" this produces: ok =
                     ' CyvoLio_PostgreSQLPlugin.RenameTable_PostgreSQL(<Param2>, <Param3>).
-                    Return (New CodeDom.CodeAssignStatement(CodeAssignOb, New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.RenameTable_PostgreSQL(" & Tools.TransformKeyVariables(Param2, True, False) & ", " & Tools.TransformKeyVariables(Param3, True, False) & ")")))
+                    Return (New CodeDom.CodeAssignStatement(target, New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.RenameTable_PostgreSQL(" & Tools.TransformKeyVariables(Param2, True, False) & ", " & Tools.TransformKeyVariables(Param3, True, False) & ")")))
                 Else
                     Return (New CodeDom.CodeSnippetExpression("CyvoLio_PostgreSQLPlugin.RenameTable_PostgreSQL(" & Tools.TransformKeyVariables(Param2, True, False) & ", " & Tools.TransformKeyVariables(Param3, True, False) & ")"))
                 End If
@@ -138,8 +138,6 @@ Public Class Renommer_Table_PostgreSQL
     End Function
 
     Public Overrides Function ResolveError(ByVal errorToResole As SZVB.Projet.Erreur, e As EventArgs) As Boolean
-        Dim Rich_TextBoxSelectionStart As Integer = 0
-        Dim Rich_TextBoxSelectionLength As Integer = 0
 
         Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         Variables.RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Renommer_Table_PostgreSQL", Reflection.Assembly.GetExecutingAssembly())

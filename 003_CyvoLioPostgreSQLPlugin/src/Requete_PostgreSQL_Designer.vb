@@ -23,9 +23,9 @@ Partial Public Class Requete_PostgreSQL_Designer
 
         System.Threading.Thread.CurrentThread.CurrentUICulture = Plugins4.Other.CurrentCulture    'Définir la culture pour l'interface avec la culture définie par la configuration du logiciel hôte de commande SZVB
         RM = New System.Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Requete_PostgreSQL", GetType(Requete_PostgreSQL).Assembly)     'Ressource qui contient les traductions
-        Label1.Content = CStr(RM.GetString("Designer_Text"))    'Afficher le titre sur le designer de l'action
-        Label2.Content = CStr(RM.GetString("Designer_Text2"))    'Afficher le titre sur le designer de l'action
-        TextBlock1.Text = CStr(RM.GetString("Designer_Collaspe"))   'Texte affiché dans le designer lorsqu'il est réduit
+        Label1.Content = RM.GetString("Designer_Text")    'Afficher le titre sur le designer de l'action
+        Label2.Content = RM.GetString("Designer_Text2")    'Afficher le titre sur le designer de l'action
+        TextBlock1.Text = RM.GetString("Designer_Collaspe")   'Texte affiché dans le designer lorsqu'il est réduit
 
         ComboBox1.Items.Clear()
         ' The empty first entry stands for no result variable. Only array variables are listed

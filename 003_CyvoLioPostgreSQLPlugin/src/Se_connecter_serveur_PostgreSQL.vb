@@ -197,9 +197,7 @@ Imports System.Activities.Presentation
                 Else
 
                     'Construit une instruction d'assignement
-                    Dim assign As New CodeDom.CodeAssignStatement(New CodeDom.CodeVariableReferenceExpression(Param7), myexpression)
-
-                    Return assign
+                    Return New CodeDom.CodeAssignStatement(New CodeDom.CodeVariableReferenceExpression(Param7), myexpression)
                 End If
             Else
                 Return Nothing
@@ -233,17 +231,17 @@ Imports System.Activities.Presentation
                 ' key is the text between the first two apostrophes of the message: "'Result'
                 ' n'est pas déclarée" gives "Result".
                 errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30451"), key)
-                Dim right As Boolean = False
+                Dim VariableExists As Boolean = False
                 Dim Create As Boolean = False
                 ' The variable is added only if no project variable already has that name, so a
                 ' second run creates no duplicate. An existing name leaves the error unresolved
                 ' and returns False.
                 For Each v As Projet.Variable In Tools.GetCurrentProjectVariableList()
                     If v.Name = key Then
-                        right = True
+                        VariableExists = True
                     End If
                 Next
-                If right = False Then
+                If VariableExists = False Then
                     Tools.GetCurrentProjectVariableList.Add(New Projet.Variable(key, False, Nothing, Nothing, False))
                     Create = True
                 End If

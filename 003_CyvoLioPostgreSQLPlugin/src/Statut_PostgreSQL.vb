@@ -79,8 +79,7 @@ Public Class Statut_PostgreSQL
             ' CustomVBCode is Nothing until the action has been confirmed once; the editor then
             ' starts empty.
             If CustomVBCode IsNot Nothing Then
-                Dim MySnippet As CodeStatement = CustomVBCode
-                CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement(MySnippet, Writer, New CodeGeneratorOptions())
+                CodeDomProvider.CreateProvider("VB").GenerateCodeFromStatement(CustomVBCode, Writer, New CodeGeneratorOptions())
             End If
             ' StringWriter keeps its text after Close, so ToString still returns the generated
             ' code.
@@ -124,9 +123,6 @@ Public Class Statut_PostgreSQL
     Public Overrides Function ResolveError(errorToResole As Erreur, e As EventArgs) As Boolean
         'Initialisation des variables
         Dim VariableExists As Boolean = False
-        Dim OkToReplace As Boolean = False
-        Dim NumberOfEOAndDefault As Integer = 0
-        Dim NumberOfEOInClasse As Integer = 0
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Statut_PostgreSQL", GetType(Statut_PostgreSQL).Assembly) 'Definition de la ressource localisation
         If errorToResole.Type = ErrorType.Error Then 'Si l'erreur est une erreur de traduction
@@ -155,7 +151,7 @@ Public Class Statut_PostgreSQL
             End If
             Return False
         Else
-            Return OkToReplace
+            Return False
         End If
     End Function
 End Class

@@ -130,13 +130,10 @@ Public Class Supprimer_Ligne_Table_PostgreSQL : Inherits Action
     End Function
 
     Public Overrides Function ResolveError(errorToResole As SZVB.Projet.Erreur, e As System.EventArgs) As Boolean
-        Dim ISOK As Boolean
-        Dim LineNumber As Integer = 0
-        Dim ColumnNumber As Integer = 0
         Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New Resources.ResourceManager("CyvoLio.PostgreSQLPlugin.Supprimer_Ligne_Table_PostgreSQL", GetType(Supprimer_Ligne_Table_PostgreSQL).Assembly)
 
-        ' Errors that are not VB errors return ISOK, which is never set, so the result is False.
+        ' Errors that are not VB errors return False.
         If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
             If errorToResole.ErrorNumber = "BC30311" Then
                 errorToResole.ErrorExplain = String.Format(Globalization.CultureInfo.InvariantCulture, RM.GetString("Error_Explain_BC30311"), Param1)
@@ -160,7 +157,7 @@ Public Class Supprimer_Ligne_Table_PostgreSQL : Inherits Action
                 Return False
             End If
         Else
-            Return ISOK
+            Return False
         End If
     End Function
 End Class

@@ -131,8 +131,6 @@ Public Class Supprimer_Table_PostgreSQL
     End Function
 
     Public Overrides Function ResolveError(ByVal errorToResole As Projet.Erreur, ByVal e As System.EventArgs) As Boolean
-        Dim compteur_Ligne As Integer = 0
-        Dim compteur_Colonne As Integer = 0
 
         ' Ce code permet de définir la culture d’une application par défaut afin que les chaînes traduites
         ' s’affichent correctement.

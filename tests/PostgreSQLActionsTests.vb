@@ -7,7 +7,7 @@ Public Class PostgreSQLActionsTests
 
     ' Action, its saved parameters ("~" between them), the parameter holding an optional result
     ' variable ("" when the variable is required), and the call the runtime module expects.
-    Public Shared ReadOnly Jobs As String()() = {
+    Public Shared ReadOnly Calls As String()() = {
         New String() {"Se_connecter_serveur_PostgreSQL", "Param2=localhost~Param3=5432~Param4=secret~Param5=base~Param6=True~Param7=texte~Param8=postgres", "Param7", "texte = CyvoLio_PostgreSQLPlugin.Connect_PostgreSQL(""localhost"", ""5432"", ""secret"", ""base"", ""postgres"", true)"},
         New String() {"Se_deconnecter_serveur_PostgreSQL", "Param1=texte", "Param1", "texte = CyvoLio_PostgreSQLPlugin.Disconnect_PostgreSQL()"},
         New String() {"Statut_PostgreSQL", "Param1=texte", "", "texte = CyvoLio_PostgreSQLPlugin.GetConnectStatus_PostgreSQL()"},
@@ -39,7 +39,7 @@ Public Class PostgreSQLActionsTests
     End Function
 
     <Theory>
-    <MemberData(NameOf(Jobs))>
+    <MemberData(NameOf(Calls))>
     Public Sub EachAction_EmitsTheCallTheModuleExpects(name As String, params As String, result As String, expected As String)
         Assert.Equal(expected, VB(Saved(name, params, NewTools()).GetVBCode(True)))
     End Sub
@@ -47,12 +47,12 @@ Public Class PostgreSQLActionsTests
     <Fact>
     Public Sub WithoutResultVariable_TheCallIsBare_AndOutsideAFunctionNothing_AndCustomCodeWins()
         Dim tools = NewTools()
-        For Each job In Jobs
-            Dim action = Saved(job(0), job(1), tools)
+        For Each entry In Calls
+            Dim action = Saved(entry(0), entry(1), tools)
             Assert.Null(action.GetVBCode(False))
-            If job(2) <> "" Then
-                CallByName(action, job(2), CallType.Set, "")
-                Assert.Equal(job(3).Substring(job(3).IndexOf("= ") + 2), VB(action.GetVBCode(True)))
+            If entry(2) <> "" Then
+                CallByName(action, entry(2), CallType.Set, "")
+                Assert.Equal(entry(3).Substring(entry(3).IndexOf("= ") + 2), VB(action.GetVBCode(True)))
             End If
             action.UseCustomVBCode = True
             action.CustomVBCode = New System.CodeDom.CodeSnippetStatement("x = 1")
@@ -64,13 +64,13 @@ Public Class PostgreSQLActionsTests
     <Fact>
     Public Sub ResolveError_DeclaresTheResultVariableOnce_AndOnlyExplainsATypeMismatch()
         Dim tools = NewTools()
-        For Each job In Jobs.Where(Function(j) j(0) <> "Se_connecter_serveur_PostgreSQL")
-            Dim action = Saved(job(0), job(1), tools)
-            Dim variable = "r_" & job(0)
-            CallByName(action, If(job(2) = "", "Param1", job(2)), CallType.Set, variable)
+        For Each entry In Calls.Where(Function(j) j(0) <> "Se_connecter_serveur_PostgreSQL")
+            Dim action = Saved(entry(0), entry(1), tools)
+            Dim variable = "r_" & entry(0)
+            CallByName(action, If(entry(2) = "", "Param1", entry(2)), CallType.Set, variable)
             For i = 1 To 2
                 Dim missing As New Erreur With {.Type = Erreur.ErrorType.Error, .ErrorNumber = "BC30451", .ErrorText = "'" & variable & "' n'est pas déclarée."}
-                Assert.True(action.ResolveError(missing, EventArgs.Empty), job(0))
+                Assert.True(action.ResolveError(missing, EventArgs.Empty), entry(0))
                 Assert.Contains(variable, missing.ErrorExplain)
                 Assert.Contains(variable, missing.ErrorSolutionExplain)
             Next
@@ -95,15 +95,15 @@ Public Class PostgreSQLActionsTests
     <Fact>
     Public Sub Forms_RefuseAnEmptyRequiredField()
         Dim tools = NewTools()
-        For Each job In Jobs.Where(Function(j) j(0) <> "Se_deconnecter_serveur_PostgreSQL")
-            Dim action = Saved(job(0), "", tools)
+        For Each entry In Calls.Where(Function(j) j(0) <> "Se_deconnecter_serveur_PostgreSQL")
+            Dim action = Saved(entry(0), "", tools)
             Dim refusal As String = Nothing, stayedOpen As Boolean
             Assert.False(Drive(Of ActionForm)(AddressOf action.Main, Sub(f)
                                                                          refusal = RefusedOK(f)
                                                                          stayedOpen = f.Visible
                                                                          Click(f, "Cancel_Button")
                                                                      End Sub))
-            Assert.False(String.IsNullOrEmpty(refusal), job(0))
+            Assert.False(String.IsNullOrEmpty(refusal), entry(0))
             Assert.True(stayedOpen)
             Assert.Null(action.Param1)
         Next
@@ -116,7 +116,7 @@ Public Class PostgreSQLActionsTests
     Public Sub ParsedCode_FillsTheFields_AndRefreshAgreesWithGetVBCode()
         Dim tools = NewTools()
         Dim notRead = {"Creer_Table_PostgreSQL", "Ajouter_Ligne_Table_PostgreSQL", "Modifier_Ligne_Table_PostgreSQL"}
-        Dim cases = Jobs.Where(Function(j) Not notRead.Contains(j(0))).Select(Function(j) {j(0), j(3)}).Concat({
+        Dim cases = Calls.Where(Function(j) Not notRead.Contains(j(0))).Select(Function(j) {j(0), j(3)}).Concat({
             New String() {"Creer_Table_PostgreSQL", "CyvoLio_PostgreSQLPlugin.CreateNewTable_PostgreSQL(""clients"", New System.Collections.Generic.List(Of String)({}), New System.Collections.Generic.List(Of String)({}))"},
             New String() {"Ajouter_Ligne_Table_PostgreSQL", "texte = CyvoLio_PostgreSQLPlugin.AddRowTable_PostgreSQL(""clients"", 1, New System.Collections.Generic.List(Of Object)({}))"}})
         For Each c In cases

@@ -100,8 +100,8 @@ Public Class Afficher_Un_Message
             Return Me.CustomVBCode
         End If
         If fromFunction Then
-            Dim Wait = If(Me.IsAsync, "Await ", "")
-            Dim InvokeExpression As New System.CodeDom.CodeMethodInvokeExpression(New System.CodeDom.CodeTypeReferenceExpression(Wait & "CyvoLio_WinRTPlugin"), "ShowMessageSync",
+            Dim awaitString = If(Me.IsAsync, "Await ", "")
+            Dim InvokeExpression As New System.CodeDom.CodeMethodInvokeExpression(New System.CodeDom.CodeTypeReferenceExpression(awaitString & "CyvoLio_WinRTPlugin"), "ShowMessageSync",
                 New System.CodeDom.CodeSnippetExpression(Me.Tools.TransformKeyVariables(Me.Param2, True, True)),
                 New System.CodeDom.CodeSnippetExpression(Me.Tools.TransformKeyVariables(Me.Param1, True, True)),
                 New System.CodeDom.CodeSnippetExpression(Me.Tools.TransformKeyVariables(Me.Param3, True, True)))

@@ -93,12 +93,12 @@ Partial Public Class Afficher_Un_Message_Form
             MsgBox(RM.GetString("Aucun_Nom"), MsgBoxStyle.Exclamation)
             Exit Sub
         End If
-        Dim final_string As String = Nothing
+        Dim buttons As String = Nothing
         For Each item As ListViewItem In ListView1.Items
-            final_string &= item.Text & ";"
+            buttons &= item.Text & ";"
         Next
-        If final_string <> Nothing Then
-            final_string = final_string.TrimEnd(";")
+        If buttons <> Nothing Then
+            buttons = buttons.TrimEnd(";")
         End If
         Dim writer As New System.IO.StringWriter
         Dim InvokeMethodExpression As CodeDom.CodeMethodInvokeExpression
@@ -107,11 +107,11 @@ Partial Public Class Afficher_Un_Message_Form
             ' with Await.
             InvokeMethodExpression = New CodeDom.CodeMethodInvokeExpression( _
                New CodeDom.CodeTypeReferenceExpression("Await CyvoLio_WinRTPlugin"), _
-               "ShowMessageSync", New CodeDom.CodeExpression() {New CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(Texte_Message_ActionTextBox.Text, True, True)), New CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(Titre_ActionTextBox.Text, True, True)), New CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(final_string, True, True))})
+               "ShowMessageSync", New CodeDom.CodeExpression() {New CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(Texte_Message_ActionTextBox.Text, True, True)), New CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(Titre_ActionTextBox.Text, True, True)), New CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(buttons, True, True))})
         Else
             InvokeMethodExpression = New CodeDom.CodeMethodInvokeExpression( _
                New CodeDom.CodeTypeReferenceExpression("CyvoLio_WinRTPlugin"), _
-               "ShowMessageSync", New CodeDom.CodeExpression() {New CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(Texte_Message_ActionTextBox.Text, True, True)), New CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(Titre_ActionTextBox.Text, True, True)), New CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(final_string, True, True))})
+               "ShowMessageSync", New CodeDom.CodeExpression() {New CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(Texte_Message_ActionTextBox.Text, True, True)), New CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(Titre_ActionTextBox.Text, True, True)), New CodeDom.CodeSnippetExpression(Tools.TransformKeyVariables(buttons, True, True))})
         End If
         ' With no variable chosen, only the call expression is emitted. Otherwise an assignment to
         ' the variable is emitted, and the parse handler tells the two forms apart.

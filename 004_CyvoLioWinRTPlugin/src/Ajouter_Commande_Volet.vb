@@ -154,8 +154,6 @@ Public Class Ajouter_Commande_Volet
     ''' </summary>
     Public Overrides Function ResolveError(ByVal errorToResole As Erreur, ByVal e As EventArgs) As Boolean
         'This function allow you to Resolve a specific error or thaking an action on it.
-        Dim current_var_number As Integer = 0
-        Dim total_var_number As Integer = 0
 
         'Defines the culture info to display the good language
         Thread.CurrentThread.CurrentUICulture = CurrentCulture
@@ -165,8 +163,6 @@ Public Class Ajouter_Commande_Volet
         If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
             If errorToResole.ErrorNumber = "BC30452" Then 'Operator '&' is not defined for type 'String' and 'Integer'. You don't put correctly your variable in the code.
                 'Delete all fantome variable
-                total_var_number = Tools.GetCurrentProjectVariableList.Count
-                current_var_number = 0
                 ' Strips every array variable's marker from both parameters. For an array named
                 ' tab, "%(VARIABLE=tab)%" is removed.
                 For Each v In Tools.GetCurrentProjectVariableList

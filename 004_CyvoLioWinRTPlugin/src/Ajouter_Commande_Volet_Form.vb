@@ -66,9 +66,9 @@ Public Class Ajouter_Commande_Volet_Form
     ''' </summary>
     Private Sub FonctionForm_OnParseCodeButtonClick(sender As System.CodeDom.CodeCompileUnit, e As EventArgs) Handles Me.OnParseCodeButtonClick
         If Not sender Is Nothing AndAlso sender.Namespaces.Count > 0 Then
-            For Each mysta As CodeStatement In CType(sender.Namespaces(0).Types(0).Members(0), CodeMemberMethod).Statements
-                If TypeOf mysta Is CodeExpressionStatement AndAlso TypeOf DirectCast(mysta, CodeExpressionStatement).Expression Is CodeMethodInvokeExpression Then
-                    With DirectCast(DirectCast(mysta, CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
+            For Each statement As CodeStatement In CType(sender.Namespaces(0).Types(0).Members(0), CodeMemberMethod).Statements
+                If TypeOf statement Is CodeExpressionStatement AndAlso TypeOf DirectCast(statement, CodeExpressionStatement).Expression Is CodeMethodInvokeExpression Then
+                    With DirectCast(DirectCast(statement, CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
                         If .Method.MethodName = "Add" AndAlso .Parameters.Count = 1 AndAlso TypeOf .Parameters(0) Is CodeObjectCreateExpression Then
                             Dim command As CodeObjectCreateExpression = DirectCast(.Parameters(0), CodeObjectCreateExpression)
                             If command.Parameters.Count = 3 Then

@@ -57,15 +57,15 @@ Public Class Determiner_Fichier_Existe_WinRT_Form
 
         Dim sw = New StringWriter
         Dim InvokeExpression As CodeMethodInvokeExpression
-        Dim mycomp As CodeDomProvider
+        Dim provider As CodeDomProvider
         Dim options = New System.CodeDom.Compiler.CodeGeneratorOptions
 
         ' The prefix goes into the type name so it comes before the call in the generated line.
-        Dim Wait = If(Async_CheckBox_Checked, "Await ", "")
+        Dim awaitString = If(Async_CheckBox_Checked, "Await ", "")
 
-        InvokeExpression = New CodeMethodInvokeExpression(New CodeTypeReferenceExpression(Wait & "CyvoLio_WinRTPlugin"), "FileExists", New CodeExpression() {New CodeSnippetExpression(Tools.TransformKeyVariables(Texte_Message_ActionTextBox.Text, True, True))})
-        mycomp = CodeDomProvider.CreateProvider("VB")
-        mycomp.GenerateCodeFromStatement(New CodeAssignStatement(New CodeVariableReferenceExpression(ComboBox1.GetSelectedVariableName), InvokeExpression), sw, options)
+        InvokeExpression = New CodeMethodInvokeExpression(New CodeTypeReferenceExpression(awaitString & "CyvoLio_WinRTPlugin"), "FileExists", New CodeExpression() {New CodeSnippetExpression(Tools.TransformKeyVariables(Texte_Message_ActionTextBox.Text, True, True))})
+        provider = CodeDomProvider.CreateProvider("VB")
+        provider.GenerateCodeFromStatement(New CodeAssignStatement(New CodeVariableReferenceExpression(ComboBox1.GetSelectedVariableName), InvokeExpression), sw, options)
 
         sw.Close()
         CodeEditor_Text = sw.ToString

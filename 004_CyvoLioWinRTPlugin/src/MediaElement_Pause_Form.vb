@@ -70,11 +70,11 @@ Public Class MediaElement_Pause_Form
                 For Each statement As Global.System.CodeDom.CodeStatement In CType(sender.Namespaces(0).Types(0).Members(0), Global.System.CodeDom.CodeMemberMethod).Statements
                     If TypeOf statement Is Global.System.CodeDom.CodeExpressionStatement Then
                         If TypeOf CType(statement, Global.System.CodeDom.CodeExpressionStatement).Expression Is Global.System.CodeDom.CodeMethodInvokeExpression Then
-                            Dim st As System.CodeDom.CodeMethodInvokeExpression = CType(CType(statement, Global.System.CodeDom.CodeExpressionStatement).Expression, Global.System.CodeDom.CodeMethodInvokeExpression)
-                            If st.Method.MethodName = "Pause" Then
-                                If TypeOf st.Method.TargetObject Is CodeDom.CodePropertyReferenceExpression Then
-                                    If Not Me.WindowsComboBox1.SetSelectedControl("Me." & CType(st.Method.TargetObject, CodeDom.CodePropertyReferenceExpression).PropertyName) Then
-                                        Me.WindowsComboBox1.SetSelectedControl(CType(st.Method.TargetObject, CodeDom.CodePropertyReferenceExpression).PropertyName)
+                            Dim expression As System.CodeDom.CodeMethodInvokeExpression = CType(CType(statement, Global.System.CodeDom.CodeExpressionStatement).Expression, Global.System.CodeDom.CodeMethodInvokeExpression)
+                            If expression.Method.MethodName = "Pause" Then
+                                If TypeOf expression.Method.TargetObject Is CodeDom.CodePropertyReferenceExpression Then
+                                    If Not Me.WindowsComboBox1.SetSelectedControl("Me." & CType(expression.Method.TargetObject, CodeDom.CodePropertyReferenceExpression).PropertyName) Then
+                                        Me.WindowsComboBox1.SetSelectedControl(CType(expression.Method.TargetObject, CodeDom.CodePropertyReferenceExpression).PropertyName)
                                     End If
                                 End If
                             End If

@@ -31,8 +31,8 @@ Partial Public Class MediaElement_Play_Designer
         ' The list is rebuilt on each load from the project's controls. It keeps only MediaElement
         ' controls, listed by full name.
         Me.ComboBox1.Items.Clear()
-        For Each lalabel In DirectCast(Me.ModelItem.GetCurrentValue(), MediaElement_Play).Tools.GetCurrentProjectWindowsControls
-            If lalabel.ControlType = "CyvoLio.SZC.WPFDesigner.Controls.MediaElement" Then Me.ComboBox1.Items.Add(lalabel.FullName)
+        For Each projectControl In DirectCast(Me.ModelItem.GetCurrentValue(), MediaElement_Play).Tools.GetCurrentProjectWindowsControls
+            If projectControl.ControlType = "CyvoLio.SZC.WPFDesigner.Controls.MediaElement" Then Me.ComboBox1.Items.Add(projectControl.FullName)
         Next
 
         Me.ComboBox1.SelectedItem = DirectCast(Me.ModelItem.GetCurrentValue(), MediaElement_Play).Param1
@@ -49,8 +49,8 @@ Partial Public Class MediaElement_Play_Designer
         ' control is gone after the refresh, nothing stays selected.
         Dim current As String = Me.ComboBox1.Text
         Me.ComboBox1.Items.Clear()
-        For Each lalabel In DirectCast(Me.ModelItem.GetCurrentValue(), MediaElement_Play).Tools.GetCurrentProjectWindowsControls
-            If lalabel.ControlType = "CyvoLio.SZC.WPFDesigner.Controls.MediaElement" Then Me.ComboBox1.Items.Add(lalabel.FullName)
+        For Each projectControl In DirectCast(Me.ModelItem.GetCurrentValue(), MediaElement_Play).Tools.GetCurrentProjectWindowsControls
+            If projectControl.ControlType = "CyvoLio.SZC.WPFDesigner.Controls.MediaElement" Then Me.ComboBox1.Items.Add(projectControl.FullName)
         Next
 
         Me.ComboBox1.SelectedItem = current

@@ -84,8 +84,8 @@ Public Class MediaElement_Stop
             Dim OutputStringWriter As New System.IO.StringWriter()
 
             If Me.CustomVBCode IsNot Nothing Then
-                Dim XMLProvider As System.CodeDom.Compiler.CodeDomProvider = System.CodeDom.Compiler.CodeDomProvider.CreateProvider("VB")
-                XMLProvider.GenerateCodeFromStatement(DirectCast(Me.CustomVBCode, System.CodeDom.CodeStatement), OutputStringWriter, New System.CodeDom.Compiler.CodeGeneratorOptions())
+                Dim VBProvider As System.CodeDom.Compiler.CodeDomProvider = System.CodeDom.Compiler.CodeDomProvider.CreateProvider("VB")
+                VBProvider.GenerateCodeFromStatement(DirectCast(Me.CustomVBCode, System.CodeDom.CodeStatement), OutputStringWriter, New System.CodeDom.Compiler.CodeGeneratorOptions())
             End If
 
             OutputStringWriter.Close()
@@ -114,21 +114,21 @@ Public Class MediaElement_Stop
 
         If fromFunction Then
 
-            Dim StartInvokeStatement As CodeDom.CodeMethodInvokeExpression
+            Dim InvokeExpression As CodeDom.CodeMethodInvokeExpression
 
             ' In VB an empty string equals Nothing, so "" takes the Else branch. "Me.Video1" gives
             ' Me.Video1.Stop(), and "Page1.Video1" gives Page1.Video1.Stop().
             If Param1 <> Nothing Then
                 If Param1.StartsWith("Me.") Then
-                    StartInvokeStatement = New CodeDom.CodeMethodInvokeExpression(New CodeDom.CodeMethodReferenceExpression(New CodeDom.CodeFieldReferenceExpression(New CodeDom.CodeThisReferenceExpression(), Param1.Substring(3)), "Stop"))
+                    InvokeExpression = New CodeDom.CodeMethodInvokeExpression(New CodeDom.CodeMethodReferenceExpression(New CodeDom.CodeFieldReferenceExpression(New CodeDom.CodeThisReferenceExpression(), Param1.Substring(3)), "Stop"))
                 Else
-                    StartInvokeStatement = New CodeDom.CodeMethodInvokeExpression(New CodeDom.CodeMethodReferenceExpression(New CodeDom.CodeTypeReferenceExpression(Param1), "Stop"))
+                    InvokeExpression = New CodeDom.CodeMethodInvokeExpression(New CodeDom.CodeMethodReferenceExpression(New CodeDom.CodeTypeReferenceExpression(Param1), "Stop"))
                 End If
             Else
-                StartInvokeStatement = New CodeDom.CodeMethodInvokeExpression(New CodeDom.CodeMethodReferenceExpression(New CodeDom.CodeTypeReferenceExpression(Param1), "Stop"))
+                InvokeExpression = New CodeDom.CodeMethodInvokeExpression(New CodeDom.CodeMethodReferenceExpression(New CodeDom.CodeTypeReferenceExpression(Param1), "Stop"))
             End If
 
-            Return StartInvokeStatement
+            Return InvokeExpression
 
         Else
             Return Nothing

@@ -47,7 +47,7 @@ Public Class Naviguer_Page_Designer
 	''' saved first because Items.Clear drops it.
 	''' </summary>
 	Private Sub ComboBox1_DropDownOpened(sender As Object, e As System.EventArgs) Handles ComboBox1.DropDownOpened
-		Dim Windows As String = ComboBox1.SelectedItem
+		Dim SelectedPage As String = ComboBox1.SelectedItem
 
 		ComboBox1.Items.Clear()
 
@@ -57,6 +57,6 @@ Public Class Naviguer_Page_Designer
 			End If
 		Next
 
-		ComboBox1.SelectedItem = Windows
+		ComboBox1.SelectedItem = SelectedPage
 	End Sub
 End Class

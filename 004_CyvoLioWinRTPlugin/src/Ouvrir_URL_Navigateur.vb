@@ -175,8 +175,6 @@ Public Class Ouvrir_URL_Navigateur
             ' Strips every %(VARIABLE=name)% token that refers to an array variable from both
             ' parameters.
             If errorToResole.ErrorNumber = "BC30452" Then
-                Dim varNumber As Integer = Tools.GetCurrentProjectVariableList.Count
-                Dim varLoopIndex As Integer = 0
 
                 For Each var In Tools.GetCurrentProjectVariableList()
                     If var.Array Then

@@ -119,8 +119,7 @@ Public Class Partager_HTML
         If UseCustomVBCode Then
             Return CustomVBCode
         ElseIf fromFunction Then
-            Dim codeMethode As New CodeSnippetExpression("e.Request.Data.SetHtmlFormat(" & Tools.TransformKeyVariables(Param1, True, True) & ")")
-            Return codeMethode
+            Return New CodeSnippetExpression("e.Request.Data.SetHtmlFormat(" & Tools.TransformKeyVariables(Param1, True, True) & ")")
         End If
 
         Return Nothing
@@ -134,15 +133,11 @@ Public Class Partager_HTML
         Thread.CurrentThread.CurrentUICulture = Plugins4.Other.CurrentCulture
         RM = New ResourceManager("CyvoLio.WinRTPlugin.Partager_HTML", GetType(Partager_HTML).Assembly)
 
-        Dim nbrevariablestest As Integer = Nothing
-        Dim nbredeboucle As Integer = Nothing
 
         If errorToResole.Type = Erreur.ErrorType.Error Then
             ' For BC30452, every %(VARIABLE=name)% placeholder that names an array variable is
             ' removed. For example, "Hi %(VARIABLE=Tab)%" with Tab an array becomes "Hi ".
             If errorToResole.ErrorNumber = "BC30452" Then
-                nbrevariablestest = Tools.GetCurrentProjectVariableList.Count
-                nbredeboucle = 0
                 For Each variable As SZVB.Projet.Variable In Tools.GetCurrentProjectVariableList
                     If variable.Array = True Then
                         ' Comparing with Nothing also treats an empty string as missing.

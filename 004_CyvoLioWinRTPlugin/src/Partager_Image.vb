@@ -138,8 +138,6 @@ Public Class Partager_Image
     ''' through and returns the Boolean default, False.
     ''' </summary>
     Public Overrides Function ResolveError(errorToResole As SZVB.Projet.Erreur, e As EventArgs) As Boolean
-        'Déclaration des variables
-        Dim countVariable As Integer = 0, progressCount As Integer = 0
         System.Threading.Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New Resources.ResourceManager("CyvoLio.WinRTPlugin.Partager_Image", GetType(Partager_Image).Assembly)
 
@@ -147,7 +145,6 @@ Public Class Partager_Image
             ' For BC30452, every %(VARIABLE=name)% marker naming an array variable is cut out of
             ' Param1. For example, "%(VARIABLE=tab)%.jpg" with tab an array becomes ".jpg".
             If errorToResole.ErrorNumber = "BC30452" Then
-                countVariable = Tools.GetCurrentProjectVariableList.Count : progressCount = 0
                 For Each currentVar As SZVB.Projet.Variable In Tools.GetCurrentProjectVariableList
                     If currentVar.Array Then
                         If Param1 <> Nothing Then

@@ -67,18 +67,18 @@ Public Class Partager_Image_Form
         ' namespace is scanned.
         If sender Is Nothing OrElse sender.Namespaces.Count <= 0 Then Exit Sub
 
-        Dim lecodeInvoke As CodeDom.CodeMethodInvokeExpression
+        Dim invokeExpression As CodeDom.CodeMethodInvokeExpression
         For Each Statement As CodeDom.CodeStatement In DirectCast(sender.Namespaces(0).Types(0).Members(0), CodeDom.CodeMemberMethod).Statements
             If TypeOf Statement Is CodeDom.CodeAssignStatement Then
                 If TypeOf DirectCast(Statement, CodeDom.CodeAssignStatement).Right Is CodeDom.CodeMethodInvokeExpression Then
 
                     'Ajouter le code à la liste
-                    lecodeInvoke = DirectCast(DirectCast(Statement, CodeDom.CodeAssignStatement).Right, CodeDom.CodeMethodInvokeExpression)
+                    invokeExpression = DirectCast(DirectCast(Statement, CodeDom.CodeAssignStatement).Right, CodeDom.CodeMethodInvokeExpression)
                     ' The file name is the second argument, after e. The count check guards the
                     ' index, and only a literal is copied; if several calls match, the last one
                     ' wins.
-                    If lecodeInvoke.Method.MethodName = "ShareImage" AndAlso lecodeInvoke.Parameters.Count >= 2 AndAlso TypeOf lecodeInvoke.Parameters(1) Is CodeDom.CodePrimitiveExpression Then
-                        ActionTextBox1.Text = CStr(DirectCast(lecodeInvoke.Parameters(1), CodeDom.CodePrimitiveExpression).Value)
+                    If invokeExpression.Method.MethodName = "ShareImage" AndAlso invokeExpression.Parameters.Count >= 2 AndAlso TypeOf invokeExpression.Parameters(1) Is CodeDom.CodePrimitiveExpression Then
+                        ActionTextBox1.Text = CStr(DirectCast(invokeExpression.Parameters(1), CodeDom.CodePrimitiveExpression).Value)
 
                     End If
                 End If

@@ -133,8 +133,7 @@ Public Class Partager_Texte
             If IsAsync Then awaitString = "Await "
             ' With IsAsync True this gives: e = Await CyvoLio_WinRTPlugin.ShareText(e, X), X being
             ' what TransformKeyVariables returns for Param1; ShareText calls e.Request.Data.SetText.
-            Dim codeMethode As New CodeSnippetExpression("e = " & awaitString & "CyvoLio_WinRTPlugin.ShareText(e, " & Tools.TransformKeyVariables(Param1, True, True) & ")")
-            Return codeMethode
+            Return New CodeSnippetExpression("e = " & awaitString & "CyvoLio_WinRTPlugin.ShareText(e, " & Tools.TransformKeyVariables(Param1, True, True) & ")")
         End If
 
 
@@ -149,15 +148,11 @@ Public Class Partager_Texte
         Thread.CurrentThread.CurrentUICulture = Plugins4.Other.CurrentCulture
         RM = New ResourceManager("CyvoLio.WinRTPlugin.Partager_Texte", GetType(Partager_Texte).Assembly)
 
-        Dim nbrevariablestest As Integer = Nothing
-        Dim nbredeboucle As Integer = Nothing
 
         If errorToResole.Type = Erreur.ErrorType.Error Then
             ' For BC30452, every %(VARIABLE=name)% placeholder that names an array variable is
             ' removed. For example, "Hi %(VARIABLE=Tab)%" with Tab an array becomes "Hi ".
             If errorToResole.ErrorNumber = "BC30452" Then
-                nbrevariablestest = Tools.GetCurrentProjectVariableList.Count
-                nbredeboucle = 0
                 For Each variable As SZVB.Projet.Variable In Tools.GetCurrentProjectVariableList
                     If variable.Array = True Then
                         ' Comparing with Nothing also treats an empty string as missing.

@@ -156,8 +156,6 @@ Public Class Partager_URL
     ''' </summary>
     Public Overrides Function ResolveError(ByVal errorToResole As Erreur, ByVal e As EventArgs) As Boolean
         'This function allow you to Resolve a specific error or thaking an action on it.
-        Dim current_var_number As Integer = 0
-        Dim total_var_number As Integer = 0
 
         'Defines the culture info to display the good language
         Thread.CurrentThread.CurrentUICulture = CurrentCulture
@@ -167,8 +165,6 @@ Public Class Partager_URL
         If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
             If errorToResole.ErrorNumber = "BC30452" Then 'Operator '&' is not defined for type 'String' and 'Integer'. You don't put correctly your variable in the code.
                 'Delete all fantome variable
-                total_var_number = Tools.GetCurrentProjectVariableList.Count
-                current_var_number = 0
                 ' Removes the markers of array variables from Param1. For an array named tab,
                 ' "x%(VARIABLE=tab)%" becomes "x".
                 For Each v In Tools.GetCurrentProjectVariableList

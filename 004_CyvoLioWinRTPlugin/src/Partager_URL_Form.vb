@@ -86,10 +86,10 @@ Public Class Partager_URL_Form
             'The Namespace contains the Declaration Type which could contains one or more member
             'Depending on the member type (function, sub, other,...)
             'the program have to parse every statements collection
-            For Each mysta As CodeStatement In CType(sender.Namespaces(0).Types(0).Members(0), CodeMemberMethod).Statements
-                If TypeOf mysta Is CodeExpressionStatement Then
-                    If TypeOf DirectCast(mysta, CodeExpressionStatement).Expression Is CodeMethodInvokeExpression Then
-                        With DirectCast(DirectCast(mysta, CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
+            For Each statement As CodeStatement In CType(sender.Namespaces(0).Types(0).Members(0), CodeMemberMethod).Statements
+                If TypeOf statement Is CodeExpressionStatement Then
+                    If TypeOf DirectCast(statement, CodeExpressionStatement).Expression Is CodeMethodInvokeExpression Then
+                        With DirectCast(DirectCast(statement, CodeExpressionStatement).Expression, CodeMethodInvokeExpression)
                             If .Method.MethodName = "SetUri" AndAlso .Parameters.Count > 0 AndAlso TypeOf .Parameters(0) Is CodeObjectCreateExpression AndAlso TypeOf DirectCast(.Parameters(0), CodeObjectCreateExpression).Parameters(0) Is CodePrimitiveExpression Then
                                 ' Only a literal argument is read back: a variable or an
                                 ' expression inside New Uri leaves the field as it is.

@@ -144,8 +144,6 @@ Public Class Telecharger_Fichier
         End If
     End Function
     Public Overrides Function ResolveError(ByVal errorToResole As SZVB.Projet.Erreur, e As System.EventArgs) As Boolean
-        Dim number_of_variable As Integer = 0
-        Dim i As Integer = 0
 
         Thread.CurrentThread.CurrentUICulture = Other.CurrentCulture
         RM = New ResourceManager("CyvoLio.WinRTPlugin.Telecharger_Fichier", GetType(Telecharger_Fichier).Assembly)
@@ -153,8 +151,6 @@ Public Class Telecharger_Fichier
         ' Errors of any other type fall through to the Function's default value, False.
         If errorToResole.Type = SZVB.Projet.Erreur.ErrorType.Error Then
             If errorToResole.ErrorNumber = "BC30452" Then
-                number_of_variable = Tools.GetCurrentProjectVariableList.Count
-                i = 0
 
                 ' For BC30452, every "%(VARIABLE=name)%" token of an array variable is removed
                 ' from both parameters. For example, "%(VARIABLE=tab)%" with tab an array leaves

@@ -61,8 +61,8 @@ Public Class Telecharger_Fichier_Form
         End If
 
         Dim sw = New StringWriter
-        Dim Wait = If(Async_CheckBox_Checked, "Await ", "")
-        Dim InvokeExpression As New CodeMethodInvokeExpression(New CodeTypeReferenceExpression(Wait & "CyvoLio_WinRTPlugin"), "DownloadFileSync",
+        Dim awaitString = If(Async_CheckBox_Checked, "Await ", "")
+        Dim InvokeExpression As New CodeMethodInvokeExpression(New CodeTypeReferenceExpression(awaitString & "CyvoLio_WinRTPlugin"), "DownloadFileSync",
                                                                New CodeSnippetExpression(Tools.TransformKeyVariables(Adresse_ActionTextBox.Text, True, True)),
                                                                New CodeSnippetExpression(Tools.TransformKeyVariables(Fichier_ActionTextBox.Text, True, True)))
         If VariablesComboBox1.GetSelectedVariableName = "" Then

@@ -77,9 +77,9 @@ Public Class VariablesComboBox
                     Ctrl_Popup.ListView1.SelectedIndices.Add(Ctrl_Popup.ListView1.Items.Count - 1)
                 End If
             End If
-            Dim lvCollection As List(Of CyvoLio.SZVB.Projet.Variable) = Me.Tools.GetCurrentProjectVariableList()
+            Dim projectVariables As List(Of CyvoLio.SZVB.Projet.Variable) = Me.Tools.GetCurrentProjectVariableList()
             Dim Var As CyvoLio.SZVB.Projet.Variable
-            For Each Var In lvCollection
+            For Each Var In projectVariables
                 If VariablesToShow = VariableType.ArrayOnly AndAlso Var.Array = False Then
                     Continue For
                 ElseIf VariablesToShow = VariableType.NotArrayOnly AndAlso Var.Array = True Then

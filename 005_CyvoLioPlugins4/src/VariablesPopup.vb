@@ -41,7 +41,7 @@ Friend Class VariablesPopup
         If Me.ListView1.SelectedItems.Count = 1 Then
             Me.DialogResult = System.Windows.Forms.DialogResult.Yes
             ' Throws InvalidCastException if the popup is not hosted in a PopupDropDown.
-            DirectCast(DirectCast(Me.Parent, PopupDropDown), System.Windows.Forms.ToolStripDropDown).Close()
+            DirectCast(Me.Parent, PopupDropDown).Close()
         End If
     End Sub
 
@@ -49,7 +49,7 @@ Friend Class VariablesPopup
         ' No is set before Close and restored to Yes right after, so every other way of closing
         ' reads as Yes.
         Me.DialogResult = System.Windows.Forms.DialogResult.No
-        DirectCast(DirectCast(Me.Parent, PopupDropDown), System.Windows.Forms.ToolStripDropDown).Close()
+        DirectCast(Me.Parent, PopupDropDown).Close()
         Me.DialogResult = System.Windows.Forms.DialogResult.Yes
     End Sub
 

@@ -125,7 +125,7 @@ Public Class WindowsComboBox
     ''' Clears every selection, then selects the node matching the stored name. With no stored
     ''' window, the "none" node is selected if it exists.
     ''' </summary>
-    Private Sub VariablesComboBox_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DropDown
+    Private Sub WindowsComboBox_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DropDown
         Ctrl_Popup.IsLoading = True
         For Each Win As TreeListNode In Ctrl_Popup.TreeListView1.Nodes
             Win.Selected = False
@@ -139,7 +139,7 @@ Public Class WindowsComboBox
         Ctrl_Popup.IsLoading = False
     End Sub
 
-    Private Sub VariablesComboBox_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DropDownClosed
+    Private Sub WindowsComboBox_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DropDownClosed
         ' Unlike the variable picker, any close with one selected node commits it. Since the
         ' current choice is preselected, closing without a change keeps it.
         If Ctrl_Popup.TreeListView1.SelectedItems.Count = 1 Then
